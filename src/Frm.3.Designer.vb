@@ -1,0 +1,4 @@
+Partial Class Frm
+    Inherits System.Windows.Forms.Form
+
+End Class

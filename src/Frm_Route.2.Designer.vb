@@ -1,0 +1,53 @@
+Partial Class Frm_Route
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents CMopen As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents S_Planeur As System.Windows.Forms.GroupBox
+    Friend WithEvents Cmd_S_Planeur_Cancel As System.Windows.Forms.Button
+    Friend WithEvents Cmd_S_Planeur_OK As System.Windows.Forms.Button
+    Friend WithEvents S_Planeur_Comments As System.Windows.Forms.TextBox
+    Friend WithEvents L_S_Planeur_Comments As System.Windows.Forms.Label
+    Friend WithEvents S_Objet As System.Windows.Forms.GroupBox
+    Friend WithEvents S_Objet_Chk_AffDetail As System.Windows.Forms.CheckBox
+    Friend WithEvents Cmd_S_Objet_Change_Repertoire As System.Windows.Forms.Button
+    Friend WithEvents S_Objet_Altitude As System.Windows.Forms.TextBox
+    Friend WithEvents S_Objet_L_HautM As System.Windows.Forms.Label
+    Friend WithEvents S_Objet_Rotation As System.Windows.Forms.TextBox
+    Friend WithEvents S_Objet_L_Rotation As System.Windows.Forms.Label
+    Friend WithEvents S_Objet_CoeffDim As System.Windows.Forms.TextBox
+    Friend WithEvents S_Objet_L_Rdim As System.Windows.Forms.Label
+    Friend WithEvents S_objet_DirFicObjet As System.Windows.Forms.Label
+    Friend WithEvents S_Objet_L_repertoire As System.Windows.Forms.Label
+    Friend WithEvents S_Piste As System.Windows.Forms.GroupBox
+    Friend WithEvents S_Park As System.Windows.Forms.GroupBox
+    Friend WithEvents S_Ligne As System.Windows.Forms.GroupBox
+    Friend WithEvents S_TextureSol As System.Windows.Forms.GroupBox
+    Friend WithEvents S_Foret As System.Windows.Forms.GroupBox
+    Friend WithEvents Fram_Opt_Surf As System.Windows.Forms.GroupBox
+    Friend WithEvents Opt_Piste As System.Windows.Forms.RadioButton
+    Friend WithEvents Opt_Park As System.Windows.Forms.RadioButton
+    Friend WithEvents Opt_Ligne As System.Windows.Forms.RadioButton
+    Friend WithEvents Opt_Foret As System.Windows.Forms.RadioButton
+    Friend WithEvents Opt_TextureSol As System.Windows.Forms.RadioButton
+    Friend WithEvents Opt_Planeur As System.Windows.Forms.RadioButton
+    Friend WithEvents Fram_Opt_Surf_Tot As System.Windows.Forms.GroupBox
+    Friend WithEvents Cmd_Opt_Surf_OK As System.Windows.Forms.Button
+    Friend WithEvents Cmd_Help_Planeur As System.Windows.Forms.Button
+    Friend WithEvents Cmd_Opt_Surf_Cancel As System.Windows.Forms.Button
+    Friend WithEvents S_Objet_Comments As System.Windows.Forms.TextBox
+    Friend WithEvents S_Objet_L_Comments As System.Windows.Forms.Label
+    Friend WithEvents Cmd_S_Objet_Cancel As System.Windows.Forms.Button
+    Friend WithEvents Cmd_S_Objet_Ok As System.Windows.Forms.Button
+    Friend WithEvents S_Objet_FileList As Microsoft.VisualBasic.Compatibility.VB6.FileListBox
+    Friend WithEvents Chk_Visu3D As System.Windows.Forms.CheckBox
+    Friend WithEvents S_Objet_L_Y As System.Windows.Forms.Label
+    Friend WithEvents S_Objet_L_X As System.Windows.Forms.Label
+    Friend WithEvents S_Objet_L_Dim As System.Windows.Forms.Label
+    Friend WithEvents S_Objet_L_Z As System.Windows.Forms.Label
+    Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
+    Friend WithEvents S_Objet_L_Dim2 As System.Windows.Forms.Label
+    Friend WithEvents S_TextureSol_Fram_Transp As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Friend WithEvents Opt_S_textureSol_Transp_0 As System.Windows.Forms.RadioButton
+    Friend WithEvents Opt_S_textureSol_Transp_192 As System.Windows.Forms.RadioButton
+End Class
