@@ -54,21 +54,6 @@ Module CONSTANT
     Public Const GRAY160 = &HA0A0A0
     Public Const GRAYc0 = &HC0C0C0
 
-    ' Ini Const
-    Public Declare Function GetPrivateProfileStringSB Lib "kernel32" _
-       Alias "GetPrivateProfileStringA" (ByVal lpApplicationName As String, _
-       ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As System.Text.StringBuilder, _
-       ByVal nSize As Int32, ByVal lpFileName As String) As Int32
-
-
-    ''' <summary>
-    ''' Both profile calls use the ANSI "A" entry points, which Declare marshals to by default; the
-    ''' StringBuilder needs a capacity of at least nSize.
-    ''' </summary>
-    Public Declare Function WritePrivateProfileString Lib _
-        "kernel32" Alias "WritePrivateProfileStringA" (ByVal _
-        lpApplicationName As String, ByVal lpKeyName As String, ByVal _
-        lpString As String, ByVal lpFileName As String) As Int32
 
     Public Declare Function RegCloseKey Lib "advapi32.dll" (ByVal HKey As Int32) As Int32
 
@@ -150,6 +135,27 @@ Module CONSTANT
         E_Planeur = 4
         E_TextureSol = 5
         E_Foret = 6
+    End Enum
+
+    ' Flag values compared with the Short flags that the code sets to 1 and 0.
+    Public Const EnServ As Short = 1
+    Public Const DsActif As Short = 0
+
+    ' Gl_TreeDX(i).PtrMotsReserves values, named by the data that each branch of Api_Sp.2.vb copies.
+    Public Enum STR_TE
+        reference = 1
+        frame = 1
+        frametransformmatrix = 2
+        cadre = 3
+        matereau = 4
+        textures = 5
+        meshes = 6
+        meshnormals = 7
+        meshmaterialliste = 8
+        matfacenormal = 9
+        mattextcoords = 10
+        meshtexturecoords = 11
+        reference2 = 11
     End Enum
 
     Public Enum Pop_Densite As Byte

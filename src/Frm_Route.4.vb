@@ -469,7 +469,7 @@ Err:
         If Gl_Trt_Click_Init = 1 Then Exit Sub
 
         If S_Foret_Opt_Pop_Dense.Checked = True Then
-            Gl_tmp_S_Foret.Opt_Densite = Struct_OptDens.ct_S_Foret_Opt_Pop_Dense
+            Gl_tmp_S_Foret.Opt_Densite = Pop_Densite.E_Dense
         End If
 
     End Sub
@@ -477,7 +477,7 @@ Err:
         If Gl_Trt_Click_Init = 1 Then Exit Sub
 
         If S_Foret_Opt_Pop_Moy.Checked = True Then
-            Gl_tmp_S_Foret.Opt_Densite = Struct_OptDens.ct_S_Foret_Opt_Pop_Moy
+            Gl_tmp_S_Foret.Opt_Densite = Pop_Densite.E_Moy
         End If
 
     End Sub
@@ -485,7 +485,7 @@ Err:
         If Gl_Trt_Click_Init = 1 Then Exit Sub
 
         If S_Foret_Opt_Pop_Faible.Checked = True Then
-            Gl_tmp_S_Foret.Opt_Densite = Struct_OptDens.ct_S_Foret_Opt_Pop_Faible
+            Gl_tmp_S_Foret.Opt_Densite = Pop_Densite.E_Faible
         End If
 
     End Sub

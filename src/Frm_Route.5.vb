@@ -177,7 +177,7 @@ gt1:
 	''' unchanged.
 	''' </summary>
 	Private Sub Cmd_S_Piste_OK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cmd_S_Piste_OK.Click
-		Gl_TypeObjet = T_Objet.TYP_S_Piste
+		Gl_TypeObjet = TypeObjet.E_Piste
 		Gl_S_Piste = Gl_tmp_S_Piste
 		
 		
@@ -524,7 +524,7 @@ gt1:
 	''' Same pattern as the runway OK, for line markings.
 	''' </summary>
 	Private Sub Cmd_S_Ligne_OK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cmd_S_Ligne_OK.Click
-		Gl_TypeObjet = T_Objet.TYP_S_ligne
+		Gl_TypeObjet = TypeObjet.E_Ligne
 		Gl_S_Ligne = Gl_tmp_S_Ligne
 		
 		

@@ -1482,7 +1482,7 @@ Public Sub PInit_Libel()
     If Gl_JD > Gl_lgE Then Exit Sub
     Do
         Cb = Mid$(Gl_E, Gl_JD, 1)
-        If Cb = Chr$(34) Then Exit Do
+        If Cb = Chr(34) Then Exit Do
         If Gl_JD >= Gl_lgE Then Exit Sub
         Gl_JD += 1
     Loop
@@ -1491,7 +1491,7 @@ Public Sub PInit_Libel()
         If Gl_JD >= Gl_lgE Then Exit Sub
         Gl_JD += 1
         Cb = Mid$(Gl_E, Gl_JD, 1)
-        If Cb = Chr$(34) Then Exit Do
+        If Cb = Chr(34) Then Exit Do
         Gl_R += Cb
     Loop
 
@@ -1508,6 +1508,18 @@ Public Sub PInit_AffLang_FrmG()
     FrmG.Fram_Language.Text = Sys_Lang("PGen_Titre_Fram")
     FrmG.Opt_Fr.Text = Sys_Lang("PGen_Opt_FR")
     FrmG.Opt_Anglais.Text = Sys_Lang("PGen_Opt_US")
+
+End Sub
+
+
+Public Sub PInit_AffLang_Frm_CLL1()
+
+    ' Affiche tous les blocs de la form Frm_CLL1 en fonction des mots du fichier de langue
+
+    Frm_CLL1.Text = Sys_Lang("Frm_CLL1")
+    Frm_CLL1.L_Lat.Text = Sys_Lang("Frm_CLL1.L_Lat")
+    Frm_CLL1.L_Lon.Text = Sys_Lang("Frm_CLL1.L_Lon")
+    Frm_CLL1.Cmd_Close.Text = Sys_Lang("Frm_CLL1.Cmd_Close")
 
 End Sub
 

@@ -422,7 +422,7 @@ Module PSais
         If Sais_TbSelPtsMult(JexprTbMult + 1).Fl_Ln1_Visible = 1 Then
             Call Psais_Pix_Ref_Vers_Pic(Sais_TbRtPt(Ptr).X, Sais_TbRtPt(Ptr).Y, MXPic, MYPic)
             PenBase_ClrSais_Ln.DashStyle = Drawing2D.DashStyle.DashDotDot
-            Gl_Graphics_Bitmap_PicMod.DrawLine(PenBase_ClrSais_Ln, MXPic, MYPic, MX, MYY)
+            Gl_Graphics_Bitmap_PicMod.DrawLine(PenBase_ClrSais_Ln, CSng(MXPic), CSng(MYPic), CSng(MX), CSng(MYY))
             PenBase_ClrSais_Ln.DashStyle = Drawing2D.DashStyle.Solid
         End If
 
@@ -440,7 +440,7 @@ Module PSais
         If Sais_TbSelPtsMult(JexprTbMult + 1).Fl_Ln2_Visible = 1 Then
             Call Psais_Pix_Ref_Vers_Pic(Sais_TbRtPt(Ptr).X, Sais_TbRtPt(Ptr).Y, MXPic, MYPic)
             PenBase_ClrSais_Ln.DashStyle = Drawing2D.DashStyle.DashDotDot
-            Gl_Graphics_Bitmap_PicMod.DrawLine(PenBase_ClrSais_Ln, MXPic, MYPic, MX, MYY)
+            Gl_Graphics_Bitmap_PicMod.DrawLine(PenBase_ClrSais_Ln, CSng(MXPic), CSng(MYPic), CSng(MX), CSng(MYY))
             PenBase_ClrSais_Ln.DashStyle = Drawing2D.DashStyle.Solid
         End If
 
@@ -461,7 +461,7 @@ Module PSais
             If Sais_TbSelPtsMult(iTb).Fl_Used = 1 Then
                 If Sais_TbSelPtsMult(iTb).Fl_Cercle_Visible = 1 Then
                     Call Psais_Pix_Ref_Vers_Pic(Sais_TbRtPt(Sais_TbSelPtsMult(iTb).Ptr).X, Sais_TbRtPt(Sais_TbSelPtsMult(iTb).Ptr).Y, MxPic, myPic)
-                    Gl_Graphics_Bitmap_PicMod.DrawEllipse(PenBase_ClrSais_Cercle, MxPic - 5, myPic - 5, 10, 10)
+                    Gl_Graphics_Bitmap_PicMod.DrawEllipse(PenBase_ClrSais_Cercle, CSng(MxPic - 5), CSng(myPic - 5), 10, 10)
                 End If
             End If
         Next iTb
@@ -474,20 +474,20 @@ Module PSais
     Public Sub PSais_DrawCrbPt3x3(ByRef Ptr As Integer, ByRef Couleur As Pen)
         Dim MX As Double
         Dim MXin As Integer
-        Dim MY As Double
+        Dim MYd As Double
         Dim MYin As Integer
         Dim RectHeight As Integer
         Dim RectWidth As Integer
 
 
-        Psais_Pix_Ref_Vers_Pic(Sais_TbRtPt(Ptr).X, Sais_TbRtPt(Ptr).Y, MX, MY)
+        Psais_Pix_Ref_Vers_Pic(Sais_TbRtPt(Ptr).X, Sais_TbRtPt(Ptr).Y, MX, MYd)
 
         If MX < 0 Then Exit Sub
         If MX > Frm.Pic.ClientRectangle.Width Then Exit Sub
-        If MY < 0 Then Exit Sub
-        If MY > Frm.Pic.ClientRectangle.Height Then Exit Sub
+        If MYd < 0 Then Exit Sub
+        If MYd > Frm.Pic.ClientRectangle.Height Then Exit Sub
 
-        MXin = MX : MYin = MY
+        MXin = MX : MYin = MYd
 
         Gl_Graphics_Bitmap_PicMod.DrawLine(Couleur, MXin - 2, MYin - 2, MXin + 2, MYin - 2)
         Gl_Graphics_Bitmap_PicMod.DrawLine(Couleur, MXin - 2, MYin, MXin + 2, MYin)
@@ -527,18 +527,18 @@ Module PSais
     Public Sub PSais_Draw_SegCrb(ByRef Ptr_Crb As Integer, ByRef Ptr As Integer, ByRef PtrSu As Integer, ByRef Clr As Pen)
         Dim Mx As Double
         Dim MxSu As Double
-        Dim MY As Double
+        Dim MYd As Double
         Dim MYSu As Double
 
-        Psais_Pix_Ref_Vers_Pic(Sais_TbRtPt(Ptr).X, Sais_TbRtPt(Ptr).Y, Mx, MY)
+        Psais_Pix_Ref_Vers_Pic(Sais_TbRtPt(Ptr).X, Sais_TbRtPt(Ptr).Y, Mx, MYd)
         Psais_Pix_Ref_Vers_Pic(Sais_TbRtPt(PtrSu).X, Sais_TbRtPt(PtrSu).Y, MxSu, MYSu)
 
         If Mx < 0 And MxSu < 0 Then Exit Sub
         If Mx > Frm.Pic.ClientRectangle.Width And MxSu > Frm.Pic.ClientRectangle.Width Then Exit Sub
-        If MY < 0 And MYSu < 0 Then Exit Sub
-        If MY > Frm.Pic.ClientRectangle.Height And MYSu > Frm.Pic.ClientRectangle.Height Then Exit Sub
+        If MYd < 0 And MYSu < 0 Then Exit Sub
+        If MYd > Frm.Pic.ClientRectangle.Height And MYSu > Frm.Pic.ClientRectangle.Height Then Exit Sub
 
-        Gl_Graphics_Bitmap_PicMod.DrawLine(Clr, Mx, MY, MxSu, MYSu)
+        Gl_Graphics_Bitmap_PicMod.DrawLine(Clr, CSng(Mx), CSng(MYd), CSng(MxSu), CSng(MYSu))
 
     End Sub
 
@@ -684,8 +684,8 @@ Module PSais
             MilPisteY1 = Gl_TbPiste(Sais_TbRt(Ptr).PtrDescr).YBmpRefCenter
 
             Call Psais_Pix_Ref_Vers_Pic(MilPisteX1, MilPisteY1, MilPisteX2, MilPisteY2)
-            Gl_Graphics_Bitmap_PicMod.DrawLine(PenBase_ClrSais_CrbSel, MilPisteX2 - 5, MilPisteY2, MilPisteX2 + 5, MilPisteY2)
-            Gl_Graphics_Bitmap_PicMod.DrawLine(PenBase_ClrSais_CrbSel, MilPisteX2, MilPisteY2 - 5, MilPisteX2, MilPisteY2 + 5)
+            Gl_Graphics_Bitmap_PicMod.DrawLine(PenBase_ClrSais_CrbSel, CSng(MilPisteX2 - 5), CSng(MilPisteY2), CSng(MilPisteX2 + 5), CSng(MilPisteY2))
+            Gl_Graphics_Bitmap_PicMod.DrawLine(PenBase_ClrSais_CrbSel, CSng(MilPisteX2), CSng(MilPisteY2 - 5), CSng(MilPisteX2), CSng(MilPisteY2 + 5))
 
         End If
 
@@ -851,8 +851,8 @@ Module PSais
             MilPisteX1 = Gl_TbPiste(Sais_TbRt(Ptr).PtrDescr).XBmpRefCenter
             MilPisteY1 = Gl_TbPiste(Sais_TbRt(Ptr).PtrDescr).YBmpRefCenter
             Call Psais_Pix_Ref_Vers_Pic(MilPisteX1, MilPisteY1, MilPisteX2, MilPisteY2)
-            Gl_Graphics_Bitmap_PicMod.DrawLine(PenBase_ClrSais_CrbNonSel, MilPisteX2 - 5, MilPisteY2, MilPisteX2 + 5, MilPisteY2)
-            Gl_Graphics_Bitmap_PicMod.DrawLine(PenBase_ClrSais_CrbNonSel, MilPisteX2, MilPisteY2 - 5, MilPisteX2, MilPisteY2 + 5)
+            Gl_Graphics_Bitmap_PicMod.DrawLine(PenBase_ClrSais_CrbNonSel, CSng(MilPisteX2 - 5), CSng(MilPisteY2), CSng(MilPisteX2 + 5), CSng(MilPisteY2))
+            Gl_Graphics_Bitmap_PicMod.DrawLine(PenBase_ClrSais_CrbNonSel, CSng(MilPisteX2), CSng(MilPisteY2 - 5), CSng(MilPisteX2), CSng(MilPisteY2 + 5))
 
         End If
 
@@ -1725,22 +1725,22 @@ suiv:
         If Sais_TbSelPtsMult(JExprTbMult + 1).Fl_Ln1_Visible = 1 Then      'si c'est PtCours qui est le Pt Ortho de Ln1 alors la lngr de Ln1 doit etre visible
             If FlPrec = 0 Then                                               'si pas de Sel entre JCourant et JPrec alors mvt de Ln1
                 PenBase_ClrSais_Ln.DashStyle = Drawing2D.DashStyle.DashDotDot
-                Gl_Graphics_Bitmap_PicMod.DrawLine(PenBase_ClrSais_Ln, MxPicPrec, MyPicPrec, MXPic + DeplX, MYPic + DeplY)
+                Gl_Graphics_Bitmap_PicMod.DrawLine(PenBase_ClrSais_Ln, CSng(MxPicPrec), CSng(MyPicPrec), CSng(MXPic + DeplX), CSng(MYPic + DeplY))
                 PenBase_ClrSais_Ln.DashStyle = Drawing2D.DashStyle.Solid
             Else                                                            'si Sel entre crbe sel et Prec alors pas de mvt ds la Ln1
                 PenBase_ClrSais_Ln.DashStyle = Drawing2D.DashStyle.DashDotDot
-                Gl_Graphics_Bitmap_PicMod.DrawLine(PenBase_ClrSais_Ln, MxPicPrec + DeplX, MyPicPrec + DeplY, MXPic + DeplX, MYPic + DeplY)
+                Gl_Graphics_Bitmap_PicMod.DrawLine(PenBase_ClrSais_Ln, CSng(MxPicPrec + DeplX), CSng(MyPicPrec + DeplY), CSng(MXPic + DeplX), CSng(MYPic + DeplY))
                 PenBase_ClrSais_Ln.DashStyle = Drawing2D.DashStyle.Solid
             End If
         End If
         If Sais_TbSelPtsMult(JExprTbMult + 1).Fl_Ln2_Visible = 1 Then
             If FlSuiv = 0 Then
                 PenBase_ClrSais_Ln.DashStyle = Drawing2D.DashStyle.DashDotDot
-                Gl_Graphics_Bitmap_PicMod.DrawLine(PenBase_ClrSais_Ln, MxPicSuiv, MyPicSuiv, MXPic + DeplX, MYPic + DeplY)
+                Gl_Graphics_Bitmap_PicMod.DrawLine(PenBase_ClrSais_Ln, CSng(MxPicSuiv), CSng(MyPicSuiv), CSng(MXPic + DeplX), CSng(MYPic + DeplY))
                 PenBase_ClrSais_Ln.DashStyle = Drawing2D.DashStyle.Solid
             Else
                 PenBase_ClrSais_Ln.DashStyle = Drawing2D.DashStyle.DashDotDot
-                Gl_Graphics_Bitmap_PicMod.DrawLine(PenBase_ClrSais_Ln, MxPicSuiv + DeplX, MyPicSuiv + DeplY, MXPic + DeplX, MYPic + DeplY)
+                Gl_Graphics_Bitmap_PicMod.DrawLine(PenBase_ClrSais_Ln, CSng(MxPicSuiv + DeplX), CSng(MyPicSuiv + DeplY), CSng(MXPic + DeplX), CSng(MYPic + DeplY))
                 PenBase_ClrSais_Ln.DashStyle = Drawing2D.DashStyle.Solid
             End If
         End If
@@ -2571,7 +2571,7 @@ Fin:
         Call Psais_Pix_Ref_Vers_Pic(XBr3, YBr3, MX1, MY1)
 
         If Sais_TbS_Objet(PtrObj).blObjetExists = False Then
-            Gl_Graphics_Bitmap_PicMod.FillRectangle(Brushes.Red, MX1 - 5, MY1 - 5, 10, 10)
+            Gl_Graphics_Bitmap_PicMod.FillRectangle(Brushes.Red, CSng(MX1 - 5), CSng(MY1 - 5), 10, 10)
             Exit Sub
         End If
 
@@ -2592,10 +2592,10 @@ Fin:
         Psais_calc_XYobj_vers_Pic(rotationradian, CoeffDim, XBr3, YBr3, XCenterObjMetre, YCenterObjMetre, rEcx, rEcy, XRect3, YRect3)
         Psais_calc_XYobj_vers_Pic(rotationradian, CoeffDim, XBr3, YBr3, XCenterObjMetre, YCenterObjMetre, rEcx, rEcyi, XRect4, YRect4)
 
-        Gl_Graphics_Bitmap_PicMod.DrawLine(penObj, XRect1, YRect1, XRect2, YRect2)
-        Gl_Graphics_Bitmap_PicMod.DrawLine(penObj, XRect2, YRect2, XRect3, YRect3)
-        Gl_Graphics_Bitmap_PicMod.DrawLine(penObj, XRect3, YRect3, XRect4, YRect4)
-        Gl_Graphics_Bitmap_PicMod.DrawLine(penObj, XRect4, YRect4, XRect1, YRect1)
+        Gl_Graphics_Bitmap_PicMod.DrawLine(penObj, CSng(XRect1), CSng(YRect1), CSng(XRect2), CSng(YRect2))
+        Gl_Graphics_Bitmap_PicMod.DrawLine(penObj, CSng(XRect2), CSng(YRect2), CSng(XRect3), CSng(YRect3))
+        Gl_Graphics_Bitmap_PicMod.DrawLine(penObj, CSng(XRect3), CSng(YRect3), CSng(XRect4), CSng(YRect4))
+        Gl_Graphics_Bitmap_PicMod.DrawLine(penObj, CSng(XRect4), CSng(YRect4), CSng(XRect1), CSng(YRect1))
 
         If Sais_TbS_Objet(PtrObj).Chk_AffDetail = False Then Exit Sub 'on dessine le contour de l'objet seulement si aff detail vrai
 
@@ -2606,7 +2606,7 @@ Fin:
         For jtb = J1 To j2
             Call Psais_calc_XYobj_vers_Pic(rotationradian, CoeffDim, XBr3, YBr3, XCenterObjMetre, YCenterObjMetre, Sais_TbSegAffObj(jtb).X1, Sais_TbSegAffObj(jtb).Y1, XSeg1, YSeg1)
             Call Psais_calc_XYobj_vers_Pic(rotationradian, CoeffDim, XBr3, YBr3, XCenterObjMetre, YCenterObjMetre, Sais_TbSegAffObj(jtb).X2, Sais_TbSegAffObj(jtb).Y2, XSeg2, YSeg2)
-            Gl_Graphics_Bitmap_PicMod.DrawLine(penObj, XSeg1, YSeg1, XSeg2, YSeg2)
+            Gl_Graphics_Bitmap_PicMod.DrawLine(penObj, CSng(XSeg1), CSng(YSeg1), CSng(XSeg2), CSng(YSeg2))
 
         Next jtb
 
