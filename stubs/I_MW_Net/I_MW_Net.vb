@@ -1,0 +1,5 @@
+' Placeholder: being written.
+Module I_MW_Net
+  Sub Main()
+  End Sub
+End Module

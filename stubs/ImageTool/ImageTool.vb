@@ -1,0 +1,5 @@
+' Placeholder: being written.
+Module ImageTool
+  Sub Main()
+  End Sub
+End Module

@@ -1,0 +1,5 @@
+' Placeholder: being written.
+Module notepad
+  Sub Main()
+  End Sub
+End Module

@@ -1,0 +1,5 @@
+' Placeholder: being written.
+Module xviewer
+  Sub Main()
+  End Sub
+End Module
