@@ -1,3 +1,5 @@
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ' Shared start for the tests: the settings file of a user who has already chosen a language,
 ' then the main form shown through My.Forms, as the program's start opens it.
 Module TestEnv
