@@ -1,0 +1,33 @@
+' Tools > Conv lat/lon: the Frm_CLL1 converter.
+Public Class LatLonTests
+
+  <Fact>
+  Public Sub ConvertsTypedLatitudeAndLongitudeIntoThreeForms()
+    MainForm()
+    Dim wForm As AptCndrX.Frm_CLL1 = AptCndrX.My.MyProject.Forms.Frm_CLL1
+    wForm.Show()
+    wForm.Txt_Lat.Text = "45.5"
+    wForm.Txt_Lon.Text = "E006:30:00"
+    Assert.True(wForm.ValidateChildren())
+    Assert.Equal({"45.5", "N45:30:00.0000", "N45*30.0000'"}, {wForm.L_LatDec.Text, wForm.L_LatDms.Text, wForm.L_LatMil.Text})
+    Assert.Equal({"6.5", "E006:30:00.0000", "E6*30.0000'"}, {wForm.L_LonDec.Text, wForm.L_LonDms.Text, wForm.L_LonMil.Text})
+    wForm.Close()
+  End Sub
+
+  <Fact>
+  Public Sub RefusesBadTextWithErrorOneAndKeepsTheField()
+    MainForm()
+    Dim wForm As AptCndrX.Frm_CLL1 = AptCndrX.My.MyProject.Forms.Frm_CLL1
+    wForm.Show()
+    wForm.Txt_Lat.Text = "X12"
+    Dim wValid As Boolean = True
+    Dim wBoxes = WithMessageBoxes(Sub() wValid = wForm.ValidateChildren())
+    Assert.False(wValid)
+    Assert.Equal(1, wBoxes.Count)
+    Assert.StartsWith("Error !!: (1)", wBoxes(0))
+    Assert.Equal("X12", wForm.Txt_Lat.Text)
+    Assert.Equal("", wForm.L_LatDec.Text)
+    wForm.Close()
+  End Sub
+
+End Class
