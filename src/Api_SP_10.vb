@@ -548,7 +548,7 @@ Partial Module Api_Sp
 				Continue For
 			End If
 
-			TexNom = Sys_AddSlashDir(Base_Resource) + "Textures_jpg\" + DATA_TAB(0) + ".jpg"
+			TexNom = Sys_AddSlashDir(Base_Resource) + "Textures_Jpg\" + DATA_TAB(0) + ".jpg"
 			If Not File.Exists(TexNom) Then
 				Gl_ErrApiGene = 1
 				PrintLine(Gl_NbFicLog, Sys_Lang("Err0012") + " " & TexNom)

@@ -307,7 +307,7 @@ Partial Public Class Frm_Route
 
         'Affectation DurctTextureRoute
         If Gl_tmp_S_Piste.Texture = "" Then
-            Gl_tmp_S_Piste.Texture = Sys_AddSlashDir(Base_Resource) + ("Textures_Jpg\pistes1.jpg")
+            Gl_tmp_S_Piste.Texture = Sys_AddSlashDir(Base_Resource) + ("Textures_Jpg\Pistes1.jpg")
         End If
 
         'Affichage Texture
@@ -318,8 +318,8 @@ Partial Public Class Frm_Route
                 wFic = wIPath.Name
                 wDir = wIPath.DirectoryName
                 wExt = wIPath.Extension
-                ' File name without its extension, e.g. "pistes1.jpg" is 11 characters minus 4 for
-                ' ".jpg", giving "pistes1".
+                ' File name without its extension, e.g. "Pistes1.jpg" is 11 characters minus 4 for
+                ' ".jpg", giving "Pistes1".
                 WS_NomTex = Mid(wFic, 1, Len(wFic) - Len(wExt))
                 Gl_DirFic_TmpTexture = Gl_tmp_S_Piste.Texture
                 bl_PisteTex_Trouv = True

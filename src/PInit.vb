@@ -1309,7 +1309,7 @@ Public Sub Pinit_AffLang_Frm()
 
     Frm.Cmd_Saisie_Objet.ToolTipText = Sys_Lang("Frm.Cmd_Saisie_Objet.ToolTipText")
     Frm.Cmd_New_Objet.ToolTipText = Sys_Lang("Frm.Cmd_New_Objet.ToolTipText")
-    Frm.Cmd_Sel_Objet.ToolTipText = Sys_Lang("Frm.Cmd_New_Objet.ToolTipText")
+    Frm.Cmd_Sel_Objet.ToolTipText = Sys_Lang("Frm.Cmd_Sel_Objet.ToolTipText")
 
     Frm.Cmd_Saisie_Routes.ToolTipText = Sys_Lang("Frm.Cmd_Saisie_Routes.ToolTipText")
     Frm.Cmd_New_Route.ToolTipText = Sys_Lang("Frm.Cmd_New_Route.ToolTipText")
@@ -1324,7 +1324,7 @@ Public Sub Pinit_AffLang_Frm()
     Frm.Cmd_Centre_Bmp.ToolTipText = Sys_Lang("Frm.Cmd_Centre_Bmp.ToolTipText")
     Frm.Cmd_Sup_Route_Ou_Pt.ToolTipText = Sys_Lang("Frm.Cmd_Sup_Route_Ou_Pt.ToolTipText")
 
-    Frm.Fram_Compile.Text = Sys_Lang(" Frm.Fram_Compile.Text")
+    Frm.Fram_Compile.Text = Sys_Lang("Frm.Fram_Compile.Text")
 
 End Sub
 
@@ -1367,7 +1367,7 @@ Public Sub PInit_AffLang_Frm_Route()
     Frm_Route.S_Foret_Opt_Pop_Dense.Text = Sys_Lang("Frm_Route.S_Foret_Opt_Pop_Dense")
     Frm_Route.S_Foret_Opt_Pop_Moy.Text = Sys_Lang("Frm_Route.S_Foret_Opt_Pop_Moy")
     Frm_Route.S_Foret_Opt_Pop_Faible.Text = Sys_Lang("Frm_Route.S_Foret_Opt_Pop_Faible")
-    Frm_Route.S_Foret_Fram_Repart.Text = Sys_Lang("Frm_Route. S_Foret_Fram_Repart")
+    Frm_Route.S_Foret_Fram_Repart.Text = Sys_Lang("Frm_Route.S_Foret_Fram_Repart")
 
     Frm_Route.S_Foret_Chk_Feuillus.Text = Sys_Lang("Frm_Route.S_Foret_Chk_Feuillus")
     Frm_Route.S_Foret_Chk_Coniferes.Text = Sys_Lang("Frm_Route.S_Foret_Chk_Coniferes")
