@@ -121,7 +121,7 @@ Partial Public Class Frm_Route
                 S_Park_L_Resol_Theor.Text = PTrim_CStr(wCoeffDim)
 
 
-                S_Park_Bmp_Texture = New Bitmap(gl_DirFic_TmpTexture)
+                S_Park_Bmp_Texture = New Bitmap(gl_DirFic_TmpTexture.Replace("\", "/"))
                 Dim wLargeur As Integer
                 Dim wHauteur As Integer
                 wLargeur = S_Park_Bmp_Texture.Width

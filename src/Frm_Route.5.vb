@@ -68,7 +68,7 @@ Partial Public Class Frm_Route
             S_Park_L_Resol_Theor.Text = PTrim_CStr(Val(IniReadValue("Parking_Taxiway", NomFicPrinc, "0", Base_Param)))
             ' A Bitmap built from a file keeps that file locked until it is disposed, which
             ' happens further down.
-            S_Park_Bmp_Texture = New Bitmap(Gl_DirFic_TmpTexture)
+            S_Park_Bmp_Texture = New Bitmap(Gl_DirFic_TmpTexture.Replace("\", "/"))
             LargeurTexturePiste = S_Park_Bmp_Texture.Width
             HauteurTexturePiste = S_Park_Bmp_Texture.Height
 
@@ -246,7 +246,7 @@ gt1:
             NomFicPrinc = Mid(value, 1, Len(value) - Len(Ext))
             Gl_DirFic_TmpTexture = Gl_tmp_S_Piste.Texture
 
-            S_Piste_Bmp_Texture = New Bitmap(Gl_DirFic_TmpTexture)
+            S_Piste_Bmp_Texture = New Bitmap(Gl_DirFic_TmpTexture.Replace("\", "/"))
             ' These are form-level fields, not locals, and the click handler reads
             ' LargeurTexturePiste for its scale.
             LargeurTexturePiste = S_Piste_Bmp_Texture.Width
