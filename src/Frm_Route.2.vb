@@ -340,7 +340,7 @@ Partial Public Class Frm_Route
                 HauteurTexturePiste = S_Piste_Bmp_Texture.Height
                 S_Piste_L_DimTex.Text = Trim(Str(LargeurTexturePiste)) + "x" + Trim(Str(HauteurTexturePiste)) 'et dim. Tex.
 
-                wPicBitmap = New Bitmap(S_Piste_PicAffTex.ClientRectangle.Width, S_Piste_PicAffTex.ClientRectangle.Height, PixelFormat.Format24bppRgb)
+                wPicBitmap = New Bitmap(S_Piste_PicAffTex.ClientRectangle.Width, S_Piste_PicAffTex.ClientRectangle.Height, PixelFormat.Format32bppRgb)
                 wPicBitmap_Graphics = Graphics.FromImage(wPicBitmap)
 
                 'Affichage de Texture Pistes sur un bitmap

@@ -128,7 +128,7 @@ Partial Public Class Frm_Route
                 wHauteur = S_Park_Bmp_Texture.Height
                 S_Park_L_Sizes.Text = Trim(Str(wLargeur)) & "x" & Trim(Str(wHauteur))
 
-                wPicBitmap = New Bitmap(S_Park_Pic.ClientRectangle.Width, S_Park_Pic.ClientRectangle.Height, System.Drawing.Imaging.PixelFormat.Format24bppRgb)
+                wPicBitmap = New Bitmap(S_Park_Pic.ClientRectangle.Width, S_Park_Pic.ClientRectangle.Height, System.Drawing.Imaging.PixelFormat.Format32bppRgb)
 
                 wPicBitmap_Graphics = Graphics.FromImage(wPicBitmap)
 
@@ -261,7 +261,7 @@ Partial Public Class Frm_Route
 			wHeight = S_TextureSol_PicAffTex.ClientRectangle.Height
 		End If
 		
-		S_Texture_Sol_Bitmap = New Bitmap(wWidth, wHeight, Imaging.PixelFormat.Format24bppRgb)
+		S_Texture_Sol_Bitmap = New Bitmap(wWidth, wHeight, Imaging.PixelFormat.Format32bppRgb)
 		' The picture box is resized to the scaled image before its ClientRectangle is used below.
 		S_TextureSol_PicAffTex.Width = wWidth
 		S_TextureSol_PicAffTex.Height = wHeight

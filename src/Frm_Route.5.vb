@@ -73,7 +73,7 @@ Partial Public Class Frm_Route
             HauteurTexturePiste = S_Park_Bmp_Texture.Height
 
             S_Park_L_Sizes.Text = Trim(Str(LargeurTexturePiste)) & "x" & Trim(Str(HauteurTexturePiste))
-            wPicBitmap = New Bitmap(S_Park_Pic.ClientRectangle.Width, S_Park_Pic.ClientRectangle.Height, Imaging.PixelFormat.Format24bppRgb)
+            wPicBitmap = New Bitmap(S_Park_Pic.ClientRectangle.Width, S_Park_Pic.ClientRectangle.Height, Imaging.PixelFormat.Format32bppRgb)
             wPicBitmap_Graphics = Graphics.FromImage(wPicBitmap)
 
             S_Park_graphics_Texture = Graphics.FromImage(S_Park_Bmp_Texture)
@@ -259,7 +259,7 @@ gt1:
             S_Piste_Largeur.Text = PTrim_CStr(Gl_tmp_S_Piste.Largeur)
             S_Piste_Dir.Text = PTrim_CStr(Gl_tmp_S_Piste.Dir)
 
-            wPicBitmap = New Bitmap(S_Piste_PicAffTex.ClientRectangle.Width, S_Piste_PicAffTex.ClientRectangle.Height, Imaging.PixelFormat.Format24bppRgb)
+            wPicBitmap = New Bitmap(S_Piste_PicAffTex.ClientRectangle.Width, S_Piste_PicAffTex.ClientRectangle.Height, Imaging.PixelFormat.Format32bppRgb)
             wPicBitmap_Graphics = Graphics.FromImage(wPicBitmap)
 
             S_Piste_graphics_Texture = Graphics.FromImage(S_Piste_Bmp_Texture)
