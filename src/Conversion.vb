@@ -1821,22 +1821,26 @@ EndLoop:
                 'Pour calculer le Min et le Max de la taille du mesh
                 If Gl_CotesDX(ptrContour).X1 < Gl_DxXMin Then
                     Gl_DxXMin = Gl_CotesDX(ptrContour).X1
-                ElseIf Gl_CotesDX(ptrContour).X1 > Gl_DxXMax Then
+                End If
+                If Gl_CotesDX(ptrContour).X1 > Gl_DxXMax Then
                     Gl_DxXMax = Gl_CotesDX(ptrContour).X1
                 End If
                 If Gl_CotesDX(ptrContour).X2 < Gl_DxXMin Then
                     Gl_DxXMin = Gl_CotesDX(ptrContour).X2
-                ElseIf Gl_CotesDX(ptrContour).X2 > Gl_DxXMax Then
+                End If
+                If Gl_CotesDX(ptrContour).X2 > Gl_DxXMax Then
                     Gl_DxXMax = Gl_CotesDX(ptrContour).X2
                 End If
                 If Gl_CotesDX(ptrContour).Y1 < Gl_DxYMin Then
                     Gl_DxYMin = Gl_CotesDX(ptrContour).Y1
-                ElseIf Gl_CotesDX(ptrContour).Y1 > Gl_DxYMax Then
+                End If
+                If Gl_CotesDX(ptrContour).Y1 > Gl_DxYMax Then
                     Gl_DxYMax = Gl_CotesDX(ptrContour).Y1
                 End If
                 If Gl_CotesDX(ptrContour).Y2 < Gl_DxYMin Then
                     Gl_DxYMin = Gl_CotesDX(ptrContour).Y2
-                ElseIf Gl_CotesDX(ptrContour).Y2 > Gl_DxYMax Then
+                End If
+                If Gl_CotesDX(ptrContour).Y2 > Gl_DxYMax Then
                     Gl_DxYMax = Gl_CotesDX(ptrContour).Y2
                 End If
                 ptrContour = ptrContour + 1

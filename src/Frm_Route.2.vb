@@ -54,6 +54,14 @@ Partial Public Class Frm_Route
         If wPicBitmap_Graphics IsNot Nothing Then wPicBitmap_Graphics.Dispose()
     End Sub
 
+    ''' <summary>
+    ''' Mono's Close validates every child, those of the hidden panels too, whose empty boxes fail
+    ''' and cancel the close; only the shown panel's controls are checked, as on Windows.
+    ''' </summary>
+    Public Overrides Function ValidateChildren() As Boolean
+        Return ValidateChildren(ValidationConstraints.Visible)
+    End Function
+
     Private Sub Frm_Route_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         '18/04/2010 : Plus de centrage dans Load, déplacé vers PrepaDisplay : Frm_Route_Place_sur_Form
         '21/04/2010 : Inversion des sub PrepaDisplay et EnableDisable
