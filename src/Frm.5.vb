@@ -184,6 +184,17 @@ Partial Public Class Frm
         '----Selection Projet Termin
         Pic.Focus()
     End Sub
+    ''' <summary>
+    ''' Mono moves the focus on Ctrl or Alt with an arrow as on a plain arrow, so Frm_KeyDown never
+    ''' sees the moves; as on Windows, those keys are left to KeyDown.
+    ''' </summary>
+    Protected Overrides Function ProcessDialogKey(ByVal keyData As Keys) As Boolean
+        Select Case keyData And Keys.KeyCode
+            Case Keys.Left, Keys.Right, Keys.Up, Keys.Down
+                If (keyData And (Keys.Alt Or Keys.Control)) <> Keys.None Then Return False
+        End Select
+        Return MyBase.ProcessDialogKey(keyData)
+    End Function
     '----Selection Projet Termin--special touche clavier
     Private Sub Frm_KeyDown(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         Dim KeyCode As Integer = eventArgs.KeyCode
