@@ -62,6 +62,11 @@ Public Class Frm_CLL1
     End Sub
 
     Private Sub Cmd_Close_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cmd_Close.Click
+        ' Closing validates the field that has the focus; a refused field must not keep the form open.
+        Txt_Lat.CausesValidation = False
+        Txt_Lon.CausesValidation = False
         Me.Close()
+        Txt_Lat.CausesValidation = True
+        Txt_Lon.CausesValidation = True
     End Sub
 End Class

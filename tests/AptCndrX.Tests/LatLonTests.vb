@@ -15,7 +15,7 @@ Public Class LatLonTests
   End Sub
 
   <Fact>
-  Public Sub RefusesBadTextWithErrorOneAndKeepsTheField()
+  Public Sub RefusesBadTextWithErrorOneAndKeepsTheFieldThenCloses()
     MainForm()
     Dim wForm As AptCndrX.Frm_CLL1 = AptCndrX.My.MyProject.Forms.Frm_CLL1
     wForm.Show()
@@ -27,7 +27,8 @@ Public Class LatLonTests
     Assert.StartsWith("Error !!: (1)", wBoxes(0))
     Assert.Equal("X12", wForm.Txt_Lat.Text)
     Assert.Equal("", wForm.L_LatDec.Text)
-    wForm.Close()
+    wForm.Cmd_Close.PerformClick()
+    Assert.False(wForm.Visible)
   End Sub
 
 End Class
