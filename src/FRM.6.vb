@@ -35,7 +35,7 @@ Partial Public Class Frm
         PInit_PlacerCtrlsSurFrm()
 
         Gl_Bitmap_PicOr = New Bitmap(Pic.ClientRectangle.Width, Pic.ClientRectangle.Height, Imaging.PixelFormat.Format24bppRgb)
-        Gl_Bitmap_PicMod = New Bitmap(Pic.ClientRectangle.Width, Pic.ClientRectangle.Height, Imaging.PixelFormat.Format24bppRgb)
+        Gl_Bitmap_PicMod = New Bitmap(Pic.ClientRectangle.Width, Pic.ClientRectangle.Height, Imaging.PixelFormat.Format32bppRgb)
 
         ' A Graphics from FromImage draws only on the bitmap it was made from, so it is recreated
         ' for the new Gl_Bitmap_PicMod.

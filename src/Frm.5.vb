@@ -724,7 +724,7 @@ SuitZoom:
         '----- Re-dimension des zones bmp au format ecran
         '
         Gl_Bitmap_PicOr = New Bitmap(Pic.ClientRectangle.Width, Pic.ClientRectangle.Height, Imaging.PixelFormat.Format24bppRgb)
-        Gl_Bitmap_PicMod = New Bitmap(Pic.ClientRectangle.Width, Pic.ClientRectangle.Height, Imaging.PixelFormat.Format24bppRgb)
+        Gl_Bitmap_PicMod = New Bitmap(Pic.ClientRectangle.Width, Pic.ClientRectangle.Height, Imaging.PixelFormat.Format32bppRgb)
         Gl_Graphics_Bitmap_PicMod = Graphics.FromImage(Gl_Bitmap_PicMod)
         '
         Gl_FlFrm_NewEnCreation = 0 'Charg-Maj moniteur 14/03/2006

@@ -109,9 +109,9 @@ Partial Public Class Frm
 
     ' Repere si c'est un repertoire
     If Gl_LigCommand <> "" Then
-      ' Only an existing directory is accepted as a command-line project. Anything else is dropped
+      ' Only an existing project file is accepted as a command-line project. Anything else is dropped
       ' and no project is loaded.
-      If Not Directory.Exists(Gl_LigCommand) Then
+      If Not File.Exists(Gl_LigCommand) Then
         Gl_LigCommand = ""
       End If
     End If

@@ -1099,9 +1099,9 @@ TestFic:
     End Sub
 
     ''' <summary>
-    ''' The chosen folder must have at least three path parts, one of them named "Landscapes" in any
-    ''' case, and the first such part wins. Everything before it, with a trailing backslash, becomes
-    ''' Gl_Tmp_Ini_Dir_Condor. For example "D:\Sim\Landscapes\Alps" gives "D:\Sim\".
+    ''' The chosen folder must have at least three path parts ("\" or "/" separated), one of them named
+    ''' "Landscapes" in any case, and the first such part wins. Everything before it, with a trailing
+    ''' backslash, becomes Gl_Tmp_Ini_Dir_Condor. For example "D:\Sim\Landscapes\Alps" gives "D:\Sim\".
     ''' </summary>
     Private Sub Cmd_Dir_Compilation_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cmd_Dir_Compilation.Click
         Dim FolderBD As New FolderBrowserDialog
@@ -1119,7 +1119,7 @@ TestFic:
 
         If FolderBD.ShowDialog = Windows.Forms.DialogResult.OK Then
             On Error Resume Next
-            taSt = Split(FolderBD.SelectedPath, "\")
+            taSt = FolderBD.SelectedPath.Split("\"c, "/"c)
             If taSt.Count >= 3 Then
                 For i = 0 To taSt.Count - 1
                     If taSt(i).ToUpper = "LANDSCAPES" Then
@@ -1175,7 +1175,7 @@ TraiteReponse:
         Dim Dir_Condor As String = llFichier.Name
         DirApt = Sys_AddSlashDir(llFichier.DirectoryName)
 
-        taDir = Gl_Tmp_Pro_Dir_Compilation.Split("\"c)
+        taDir = Gl_Tmp_Pro_Dir_Compilation.Split("\"c, "/"c)
         iRl = taDir.Count
         If iRl < 2 Then
             Exit Sub

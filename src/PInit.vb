@@ -1244,10 +1244,10 @@ Public Sub PInit_EndLoad(ByRef WFicLoad As String)
 
     PSais_DebScroll()
 
-    ' Both bitmaps take the size of Pic's client area and the same 24-bit format required of the
-    ' map.
+    ' Both bitmaps take the size of Pic's client area; the shown one is 32-bit, as Mono's PictureBox
+    ' does not draw a 24-bit image.
     Gl_Bitmap_PicOr = New System.Drawing.Bitmap(Frm.Pic.ClientRectangle.Width, Frm.Pic.ClientRectangle.Height, System.Drawing.Imaging.PixelFormat.Format24bppRgb)
-    Gl_Bitmap_PicMod = New System.Drawing.Bitmap(Frm.Pic.ClientRectangle.Width, Frm.Pic.ClientRectangle.Height, System.Drawing.Imaging.PixelFormat.Format24bppRgb)
+    Gl_Bitmap_PicMod = New System.Drawing.Bitmap(Frm.Pic.ClientRectangle.Width, Frm.Pic.ClientRectangle.Height, System.Drawing.Imaging.PixelFormat.Format32bppRgb)
     Gl_Graphics_Bitmap_PicMod = System.Drawing.Graphics.FromImage(Gl_Bitmap_PicMod)
 
     PSais_LoadWPic()

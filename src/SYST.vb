@@ -210,7 +210,7 @@ Module SYST
         ' Recup du nom de fichier ==================================
         '
         For Prk = Len(DirFic) To 1 Step -1
-            If Mid(DirFic, Prk, 1) = "\" Then
+            If Mid(DirFic, Prk, 1) = "\" Or Mid(DirFic, Prk, 1) = "/" Then
                 PPt = Prk
                 Exit For
             End If
