@@ -188,6 +188,40 @@ Public Class ProjectTests
     Assert.Equal(1, Sais_JMaxRt)
   End Sub
 
+  ' A recent entry whose file is gone gives error 33 and leaves the list.
+  <Fact>
+  Public Sub RecentEntryOfAMissingFileGivesError33AndLeavesTheList()
+    Dim wFrm As AptCndrX.Frm = MainForm()
+    Dim wPro As String = NewProject(wFrm)
+    Gl_FlProCharge = 0
+    Dim wTexts As List(Of String) = WithMessageBoxes(Sub() wFrm.Click_mnu_File_Prec(wPro))
+    Assert.Contains(wTexts, Function(t) t.Contains("(33)"))
+    Assert.NotEqual(wPro, Gl_FilesPrecMnu(1))
+    Assert.Equal(0, Gl_FlProCharge)
+  End Sub
+
+  ' Save as under the project's own name is refused; Cancel at the save prompt of Close or of the
+  ' window's closing keeps the project; Reinit after Yes empties the routes in memory.
+  <Fact>
+  Public Sub SaveAsSameNameCloseQuitCancelAndReinit()
+    Dim wFrm As AptCndrX.Frm = MainForm()
+    Dim wPro As String = NewProject(wFrm)
+    Dim wTexts As List(Of String) = WithMessageBoxes(Sub() PInit_Save(1, wPro))
+    Assert.Contains(wTexts, Function(t) t.Contains("(14)"))
+    Assert.False(File.Exists(wPro))
+
+    WithMessageBoxes(Sub() CallPrivate(wFrm, "Mnu_File_Close_Click", Nothing, EventArgs.Empty), DialogResult.Cancel)
+    Assert.Equal(1, Gl_FlProCharge)
+    Dim wClosing As New FormClosingEventArgs(CloseReason.UserClosing, False)
+    WithMessageBoxes(Sub() CallPrivate(wFrm, "Frm_FormClosing", wFrm, wClosing), DialogResult.Cancel)
+    Assert.True(wClosing.Cancel)
+    Assert.Equal(1, Gl_FlProCharge)
+
+    WithMessageBoxes(Sub() CallPrivate(wFrm, "Mnu_Reinit_Click", Nothing, EventArgs.Empty), DialogResult.Yes)
+    Assert.Equal(0, Sais_JMaxRt)
+    Assert.Equal(1, Gl_FlProCharge)
+  End Sub
+
   ' A folder given on the command line is dropped; a project file is loaded at start.
   <Fact>
   Public Sub CommandLineLoadsAProjectFileAndDropsAFolder()
