@@ -185,8 +185,8 @@ Module SYST
 9999:
     End Function
     ''' <summary>
-    ''' Same split and name rule as S_CtrlDirFic, but neither the directory nor the file is checked
-    ''' on disk.
+    ''' Same split and name rule as S_CtrlDirFic, but "/" also separates, and neither the directory
+    ''' nor the file is checked on disk.
     ''' </summary>
     Sub S_DegDirFic(ByRef InDirFic As String, ByRef OutDir As String, ByRef OutFic As String, ByRef OutFlerr As Byte)
         ' InDirFic Chemin d'acces a un fichier
