@@ -275,10 +275,15 @@ Suite:
         'Teste si les crbs in déja décrits ne sont pas croisés
         JM3 = Api_VerCrbCroise()
         If (JM3 <> 0) Then
-            TStr = Api_Sp_Retrieve_Comments_Sur_Gl(Apa_TbRt(JRT).PtrDescr, _
-               Apa_TbRt(JRT).TypeObjet)
-            PrintLine(Gl_NbFicLog, SYST.Sys_Lang("Err0004") & " " & _
-               TStr)
+            ' One line per crossing outline, naming it by its comment.
+            For JRT = 1 To Apa_JMaxTbRt
+                If Api_Ver1crbCroise(JRT) = 1 Then
+                    TStr = Api_Sp_Retrieve_Comments_Sur_Gl(Apa_TbRt(JRT).PtrDescr, _
+                       Apa_TbRt(JRT).TypeObjet)
+                    PrintLine(Gl_NbFicLog, SYST.Sys_Lang("Err0004") & " " & _
+                       TStr)
+                End If
+            Next JRT
             InblErr = True
         Else
             'Decoupe des poly en concave / Convexe

@@ -555,7 +555,7 @@ Partial Module Api_Sp
 				Continue For
 			End If
 
-			Dim bmap As System.Drawing.Bitmap = New System.Drawing.Bitmap(TexNom)
+			Dim bmap As System.Drawing.Bitmap = New System.Drawing.Bitmap(TexNom.Replace("\", "/"))
 			IbmpWDim = bmap.Width
 			bmap = Nothing
 

@@ -230,7 +230,7 @@ lb_SuiteAddPt:
     ''' TbPts is an array, so filling its elements below changes the caller's array even though it
     ''' is passed ByVal.
     ''' </summary>
-    Sub Api_Sp_Calc_Pts_TextureSol(ByRef jrt As Integer, ByVal TbPts() As st_PtApa, ByVal blErr As Boolean)
+    Sub Api_Sp_Calc_Pts_TextureSol(ByRef jrt As Integer, ByVal TbPts() As st_PtApa, ByRef blErr As Boolean)
 
 
         'Decoupe les textures du sol
@@ -319,7 +319,7 @@ lb_SuiteAddPt:
         ' the pixel span inclusive. Example: (100,200) to (355,455) copies a 256 x 256 area,
         ' scaled to DimTexture.
         Gr.DrawImage(Gl_Bitmap_Carte, New System.Drawing.Rectangle(0, 0, Gl_TbTextureSol.DimTexture, Gl_TbTextureSol.DimTexture), TbPtex(1).X, TbPtex(1).Y, TbPtex(3).X - TbPtex(1).X + 1, TbPtex(3).Y - TbPtex(1).Y + 1, System.Drawing.GraphicsUnit.Pixel)
-        Bmp.Save(Gl_DirFic_TmpTextureSol24, System.Drawing.Imaging.ImageFormat.Bmp)
+        Bmp.Save(Gl_DirFic_TmpTextureSol24.Replace("\", "/"), System.Drawing.Imaging.ImageFormat.Bmp)
         Bmp = Nothing
 
         'Création du mask 8bits
@@ -740,7 +740,7 @@ lb_IntersecY:
 
             pta = Apa_TbRt(jrt).PtrDescr
             Try
-                Bmp = New Bitmap(Gl_TbPark(pta).Texture)
+                Bmp = New Bitmap(Gl_TbPark(pta).Texture.Replace("\", "/"))
             Catch Ex As Exception
                 Gl_ErrApiGene = 1
                 PrintLine(Gl_NbFicLog, Sys_Lang("Err0005") & " " & Gl_TbPark(pta).Texture)

@@ -424,7 +424,7 @@ suite01:
             ReDim Preserve Api_TbPL3(Api_Jalloc_TbPl3)
         End If
     End Sub
-    Public Sub Api_Sp_Creat_Polys_Lig(ByVal inBlErr As Boolean)
+    Public Sub Api_Sp_Creat_Polys_Lig(ByRef inBlErr As Boolean)
         inBlErr = False
         Api_Alloc_ApaRT_RtPt()
         Dim Rt As Integer, JCB As Integer, NbPtsSup As Integer, J As Integer, NbPts As Integer, TbXY3() As st_PtApa, TbXY4() As st_PtApa, NbPts2 As Integer

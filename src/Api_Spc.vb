@@ -9,7 +9,7 @@ Partial Module Api_Sp
     ''' coordinates on the first four. Index 0 is never written. Points are stored before the
     ''' texture is opened, so they are already set when the texture fails to load.
     ''' </summary>
-    Public Sub Api_Sp_Calc_Pts_Piste(ByRef jrt As Integer, ByVal TbPts() As VARIABLE.st_PtApa, ByVal blErr As Boolean)
+    Public Sub Api_Sp_Calc_Pts_Piste(ByRef jrt As Integer, ByVal TbPts() As VARIABLE.st_PtApa, ByRef blErr As Boolean)
         Dim jPt As Long
         Dim ptrDebRt As Long
         Dim ptrFinRt As Long
@@ -59,7 +59,7 @@ Partial Module Api_Sp
 
         '-----Calcul des coordonnees texture
         Try
-            w = New System.Drawing.Bitmap(S.Texture)
+            w = New System.Drawing.Bitmap(S.Texture.Replace("\", "/"))
         Catch ex As Exception
             PrintLine(VARIABLE.Gl_NbFicLog, SYST.Sys_Lang("Err0005") & " " & S.Texture)
             blErr = True

@@ -168,6 +168,13 @@ fin:
             Dim DiffLong As Integer
             DiffLong = 6 - lgpartEnt1
             tmppartEnt2 = CLng(tmppartEnt2 / CDbl(Math.Pow(10, (lgpartdec1 - DiffLong))))
+            ' Rounding up can carry into a seventh digit (9.99999999 gives 1000000): the carry is
+            ' one more integer digit, so one decimal less.
+            If tmppartEnt2 >= 1000000 Then
+                tmppartEnt2 = tmppartEnt2 \ 10
+                lgpartEnt1 = lgpartEnt1 + 1
+                DiffLong = DiffLong - 1
+            End If
             lgpartdec1 = DiffLong
         End If
         ' With no integer part all six places are decimals, so leading zeros must stay. Example:

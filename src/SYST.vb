@@ -345,7 +345,7 @@ Module SYST
         If Len(LDir) = 0 Then GoTo 9999
 
         For Pt = Len(LDir) To 1 Step -1
-            If Mid(LDir, Pt, 1) = "\" Then Exit For
+            If Mid(LDir, Pt, 1) = "\" Or Mid(LDir, Pt, 1) = "/" Then Exit For
         Next
 
         ' No separator at all, as in "C:", is an error.
