@@ -1058,8 +1058,8 @@ Cherche:
     End Sub
 
     ''' <summary>
-    ''' Stores everything between "{" and "}" as the reference text, trailing spaces included.
-    ''' Example: "{ Mat1 }" stores "Mat1 ".
+    ''' Stores the name between "{" and "}" as the reference text, without the spaces around it,
+    ''' so it matches the material's name. Example: "{ Mat1 }" stores "Mat1".
     ''' </summary>
     Sub DecodeDX_Reference(ByRef IndTree As Integer, ByRef blFin As Boolean, ByRef FlErr As Integer)
         Dim flfin As Boolean
@@ -1078,7 +1078,7 @@ Cherche:
         Gl_JD = Gl_JD - 1
         VerifAllocChainesDX()
         Gl_JMax_chainesDX = Gl_JMax_chainesDX + 1
-        Gl_ChainesDX(Gl_JMax_chainesDX) = stwork
+        Gl_ChainesDX(Gl_JMax_chainesDX) = stwork.Trim
         Gl_TreeDX(IndTree).PtrDeb = Gl_JMax_chainesDX ' on pointe sur Gl_ChainesDX(ptr)
         Exit Sub
 fin:
