@@ -168,6 +168,13 @@ fin:
             Dim DiffLong As Integer
             DiffLong = 6 - lgpartEnt1
             tmppartEnt2 = CLng(tmppartEnt2 / CDbl(Math.Pow(10, (lgpartdec1 - DiffLong))))
+            ' Rounding up can carry into a seventh digit (9.99999999 gives 1000000): the carry is
+            ' one more integer digit, so one decimal less.
+            If tmppartEnt2 >= 1000000 Then
+                tmppartEnt2 = tmppartEnt2 \ 10
+                lgpartEnt1 = lgpartEnt1 + 1
+                DiffLong = DiffLong - 1
+            End If
             lgpartdec1 = DiffLong
         End If
         ' With no integer part all six places are decimals, so leading zeros must stay. Example:
@@ -1051,8 +1058,8 @@ Cherche:
     End Sub
 
     ''' <summary>
-    ''' Stores everything between "{" and "}" as the reference text, trailing spaces included.
-    ''' Example: "{ Mat1 }" stores "Mat1 ".
+    ''' Stores the name between "{" and "}" as the reference text, without the spaces around it,
+    ''' so it matches the material's name. Example: "{ Mat1 }" stores "Mat1".
     ''' </summary>
     Sub DecodeDX_Reference(ByRef IndTree As Integer, ByRef blFin As Boolean, ByRef FlErr As Integer)
         Dim flfin As Boolean
@@ -1071,7 +1078,7 @@ Cherche:
         Gl_JD = Gl_JD - 1
         VerifAllocChainesDX()
         Gl_JMax_chainesDX = Gl_JMax_chainesDX + 1
-        Gl_ChainesDX(Gl_JMax_chainesDX) = stwork
+        Gl_ChainesDX(Gl_JMax_chainesDX) = stwork.Trim
         Gl_TreeDX(IndTree).PtrDeb = Gl_JMax_chainesDX ' on pointe sur Gl_ChainesDX(ptr)
         Exit Sub
 fin:
