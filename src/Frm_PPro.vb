@@ -154,6 +154,9 @@ TestFic:
     ''' </summary>
     Private Sub Frm_PPro_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         G_TbApt = Nothing
+        ' Closing validates the fields, the greyed ones too under Mono; a refused one must not keep
+        ' the dialog open.
+        e.Cancel = False
     End Sub
 
     ''' <summary>

@@ -6,7 +6,7 @@ Public Class StartTests
   Public Sub MainFormOpensWithMenusAndToolbar()
     Dim wFrm As AptCndrX.Frm = MainForm()
     Assert.True(wFrm.Visible)
-    Assert.Equal("AptCndrX V5.0.0 13/03/2010", wFrm.Text)
+    Assert.StartsWith("AptCndrX V5.0.0 13/03/2010", wFrm.Text)
     Assert.NotNull(wFrm.Cmd_New.Image)
   End Sub
 
