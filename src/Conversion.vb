@@ -168,6 +168,13 @@ fin:
             Dim DiffLong As Integer
             DiffLong = 6 - lgpartEnt1
             tmppartEnt2 = CLng(tmppartEnt2 / CDbl(Math.Pow(10, (lgpartdec1 - DiffLong))))
+            ' Rounding up can carry into a seventh digit (9.99999999 gives 1000000): the carry is
+            ' one more integer digit, so one decimal less.
+            If tmppartEnt2 >= 1000000 Then
+                tmppartEnt2 = tmppartEnt2 \ 10
+                lgpartEnt1 = lgpartEnt1 + 1
+                DiffLong = DiffLong - 1
+            End If
             lgpartdec1 = DiffLong
         End If
         ' With no integer part all six places are decimals, so leading zeros must stay. Example:
@@ -1051,8 +1058,8 @@ Cherche:
     End Sub
 
     ''' <summary>
-    ''' Stores everything between "{" and "}" as the reference text, trailing spaces included.
-    ''' Example: "{ Mat1 }" stores "Mat1 ".
+    ''' Stores the name between "{" and "}" as the reference text, without the spaces around it,
+    ''' so it matches the material's name. Example: "{ Mat1 }" stores "Mat1".
     ''' </summary>
     Sub DecodeDX_Reference(ByRef IndTree As Integer, ByRef blFin As Boolean, ByRef FlErr As Integer)
         Dim flfin As Boolean
@@ -1071,7 +1078,7 @@ Cherche:
         Gl_JD = Gl_JD - 1
         VerifAllocChainesDX()
         Gl_JMax_chainesDX = Gl_JMax_chainesDX + 1
-        Gl_ChainesDX(Gl_JMax_chainesDX) = stwork
+        Gl_ChainesDX(Gl_JMax_chainesDX) = stwork.Trim
         Gl_TreeDX(IndTree).PtrDeb = Gl_JMax_chainesDX ' on pointe sur Gl_ChainesDX(ptr)
         Exit Sub
 fin:
@@ -1821,22 +1828,26 @@ EndLoop:
                 'Pour calculer le Min et le Max de la taille du mesh
                 If Gl_CotesDX(ptrContour).X1 < Gl_DxXMin Then
                     Gl_DxXMin = Gl_CotesDX(ptrContour).X1
-                ElseIf Gl_CotesDX(ptrContour).X1 > Gl_DxXMax Then
+                End If
+                If Gl_CotesDX(ptrContour).X1 > Gl_DxXMax Then
                     Gl_DxXMax = Gl_CotesDX(ptrContour).X1
                 End If
                 If Gl_CotesDX(ptrContour).X2 < Gl_DxXMin Then
                     Gl_DxXMin = Gl_CotesDX(ptrContour).X2
-                ElseIf Gl_CotesDX(ptrContour).X2 > Gl_DxXMax Then
+                End If
+                If Gl_CotesDX(ptrContour).X2 > Gl_DxXMax Then
                     Gl_DxXMax = Gl_CotesDX(ptrContour).X2
                 End If
                 If Gl_CotesDX(ptrContour).Y1 < Gl_DxYMin Then
                     Gl_DxYMin = Gl_CotesDX(ptrContour).Y1
-                ElseIf Gl_CotesDX(ptrContour).Y1 > Gl_DxYMax Then
+                End If
+                If Gl_CotesDX(ptrContour).Y1 > Gl_DxYMax Then
                     Gl_DxYMax = Gl_CotesDX(ptrContour).Y1
                 End If
                 If Gl_CotesDX(ptrContour).Y2 < Gl_DxYMin Then
                     Gl_DxYMin = Gl_CotesDX(ptrContour).Y2
-                ElseIf Gl_CotesDX(ptrContour).Y2 > Gl_DxYMax Then
+                End If
+                If Gl_CotesDX(ptrContour).Y2 > Gl_DxYMax Then
                     Gl_DxYMax = Gl_CotesDX(ptrContour).Y2
                 End If
                 ptrContour = ptrContour + 1

@@ -184,6 +184,17 @@ Partial Public Class Frm
         '----Selection Projet Termin
         Pic.Focus()
     End Sub
+    ''' <summary>
+    ''' Mono moves the focus on Ctrl or Alt with an arrow as on a plain arrow, so Frm_KeyDown never
+    ''' sees the moves; as on Windows, those keys are left to KeyDown.
+    ''' </summary>
+    Protected Overrides Function ProcessDialogKey(ByVal keyData As Keys) As Boolean
+        Select Case keyData And Keys.KeyCode
+            Case Keys.Left, Keys.Right, Keys.Up, Keys.Down
+                If (keyData And (Keys.Alt Or Keys.Control)) <> Keys.None Then Return False
+        End Select
+        Return MyBase.ProcessDialogKey(keyData)
+    End Function
     '----Selection Projet Termin--special touche clavier
     Private Sub Frm_KeyDown(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         Dim KeyCode As Integer = eventArgs.KeyCode
@@ -736,7 +747,7 @@ SuitZoom:
         '----- Re-dimension des zones bmp au format ecran
         '
         Gl_Bitmap_PicOr = New Bitmap(Pic.ClientRectangle.Width, Pic.ClientRectangle.Height, Imaging.PixelFormat.Format24bppRgb)
-        Gl_Bitmap_PicMod = New Bitmap(Pic.ClientRectangle.Width, Pic.ClientRectangle.Height, Imaging.PixelFormat.Format24bppRgb)
+        Gl_Bitmap_PicMod = New Bitmap(Pic.ClientRectangle.Width, Pic.ClientRectangle.Height, Imaging.PixelFormat.Format32bppRgb)
         Gl_Graphics_Bitmap_PicMod = Graphics.FromImage(Gl_Bitmap_PicMod)
         '
         Gl_FlFrm_NewEnCreation = 0 'Charg-Maj moniteur 14/03/2006
