@@ -396,18 +396,6 @@ TrtTab:
 TrtErr:
     End Sub
 
-    ''' <summary>
-    ''' Windows leaves Ctrl and Alt with an arrow to KeyDown above; Mono's form would take them to
-    ''' move the focus between its controls.
-    ''' </summary>
-    Protected Overrides Function ProcessDialogKey(ByVal keyData As System.Windows.Forms.Keys) As Boolean
-        Select Case keyData And System.Windows.Forms.Keys.KeyCode
-            Case System.Windows.Forms.Keys.Left, System.Windows.Forms.Keys.Right, System.Windows.Forms.Keys.Up, System.Windows.Forms.Keys.Down
-                If (keyData And (System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.Alt)) <> 0 Then Return False
-        End Select
-        Return MyBase.ProcessDialogKey(keyData)
-    End Function
-
 
     '---- Constructeur classe
     '
