@@ -568,6 +568,8 @@ SuitCom:
         If e.X > X1_I Then Exit Sub
         If e.Y < Y0_I Then Exit Sub
         If e.Y > Y1_I Then Exit Sub
+        ' The aimed map point is taken at the zoom it was aimed at.
+        Call PSais_Pix_Pic_Vers_Ref(Pic_SourisX, Pic_SourisY, IPt_X, IPt_Y)
         '
         '----- Change coefficient zoom et aff si plage dispo
         '
@@ -600,7 +602,6 @@ SuitZoom:
         '
         '----Centre l'affichage sur le Pt vise (memorise)
         '
-        Call PSais_Pix_Pic_Vers_Ref(Pic_SourisX, Pic_SourisY, IPt_X, IPt_Y)
         Call PSais_CalcCenterScreen_Dem(IPt_X, IPt_Y)
         Call psais_aff_tout()
         '----Selection Projet Termin

@@ -149,15 +149,22 @@ TestFic:
     End Sub
 
     ''' <summary>
-    ''' The airport table is released on close; it is rebuilt from the file each time the list is
-    ''' loaded.
+    ''' The airport table and its count are released on close; they are rebuilt from the file each
+    ''' time the list is loaded.
     ''' </summary>
     Private Sub Frm_PPro_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         G_TbApt = Nothing
-        ' Closing validates the fields, the greyed ones too under Mono; a refused one must not keep
-        ' the dialog open.
-        e.Cancel = False
+        G_NbApt = 0
     End Sub
+
+    ''' <summary>
+    ''' Mono's Close checks every field, the greyed ones holding -1 too, and shows their messages. On
+    ''' Windows a closing form checks only the focused field, which after a click on OK or Cancel is
+    ''' the button, the field left having been checked as the focus moved.
+    ''' </summary>
+    Public Overrides Function ValidateChildren() As Boolean
+        Return True
+    End Function
 
     ''' <summary>
     ''' In creation mode (Gl_FlFrm_NewEnCreation = 1) every project value is reset to the unset

@@ -242,7 +242,7 @@ Suite:
         ' Example: 45.5125 gives 45 degrees, then 1845 seconds, which splits into 30 min and 45 s,
         ' giving "N45:30:45.0000".
         Degres = CInt(SYST.Mth_PartEnt(LatTrav))
-        Secondes = (LatTrav - Degres) * 3600.0#
+        Secondes = Math.Round((LatTrav - Degres) * 3600.0#, 4)
 
         minutes = CInt(SYST.Mth_PartEnt(Secondes / 60))
         Secondes = Secondes - (minutes * 60)
@@ -279,7 +279,7 @@ Suite:
         Lontrav = Math.Abs(Lon)
 
         Degres = CInt(SYST.Mth_PartEnt(Lontrav))
-        Secondes = (Lontrav - Degres) * 3600.0#
+        Secondes = Math.Round((Lontrav - Degres) * 3600.0#, 4)
 
         minutes = CInt(SYST.Mth_PartEnt(Secondes / 60))
         Secondes = Secondes - (minutes * 60)

@@ -8,17 +8,20 @@ Imports System.Reflection
 Public Class ProjectTests
   Implements IDisposable
 
-  Private mRoot As String
+  Private mRoots As New List(Of String)
   Private mParam As String
+  Private mStaleClick As Exception
 
   ' Each test ends with no project loaded, as File > Close leaves the main form, the parameters
   ' file it had, and its temp folder removed.
   Public Sub Dispose() Implements IDisposable.Dispose
-    If mRoot Is Nothing Then Exit Sub
+    If mRoots.Count = 0 Then Exit Sub
     Gl_FlProCharge = 0
     CallPrivate(AptCndrX.My.MyProject.Forms.Frm, "Mnu_File_Close_Click", Nothing, EventArgs.Empty)
     Base_Param = mParam
-    Directory.Delete(mRoot, True)
+    For Each wRoot As String In mRoots
+      Directory.Delete(wRoot, True)
+    Next
   End Sub
 
   Private Shared Function CallPrivate(ByVal Target As Object, ByVal Name As String, ByVal ParamArray Args() As Object) As Object
@@ -41,8 +44,8 @@ Public Class ProjectTests
   ' Returns the scenery folder <tmp>/Sim/Landscapes/Alps; the map is <tmp>/map.bmp.
   Private Function MakeScenery(ByRef MapPath As String) As String
     Dim wRoot As String = Path.Combine(Path.GetTempPath(), "aptproj-" & Guid.NewGuid().ToString("N"))
-    mRoot = wRoot
-    mParam = Base_Param
+    If mRoots.Count = 0 Then mParam = Base_Param
+    mRoots.Add(wRoot)
     Dim wAlps As String = Path.Combine(wRoot, "Sim", "Landscapes", "Alps")
     Directory.CreateDirectory(Path.Combine(wAlps, "World", "Textures"))
     Dim wApt As New List(Of Byte)
@@ -75,14 +78,17 @@ Public Class ProjectTests
 
   ' File > New as the toolbar button runs it, with the dialog filled as the user fills it: project
   ' name, map, centre pixel 20x15 at 46.5 N 7.5 E and 2 m per pixel, the scenery folder, then a
-  ' click on the first airport, Check and OK. Returns the project file name.
-  Private Function NewProject(ByVal wFrm As AptCndrX.Frm) As String
+  ' click on the given airport and OK. Returns the project file name. A click on the list that an
+  ' earlier dialog left comes first; what it throws is kept in mStaleClick.
+  Private Function NewProject(ByVal wFrm As AptCndrX.Frm, Optional ByVal Airport As Integer = 0) As String
     Dim wMap As String = ""
     Dim wAlps As String = MakeScenery(wMap)
     Dim wPro As String = Path.Combine(Path.GetDirectoryName(wMap), "test.CdX")
     Dim wDlg As AptCndrX.Frm_PPro = AptCndrX.My.MyProject.Forms.Frm_PPro
     Gl_FlProCharge = 0
     WhenShown(wDlg, Sub()
+                      If wDlg.LBox_Airport.Items.Count > 0 Then wDlg.LBox_Airport.SelectedIndex = 0
+                      mStaleClick = Record.Exception(Sub() CallPrivate(wDlg, "LBox_Airport_Click", wDlg, EventArgs.Empty))
                       Gl_Tmp_Pro_NomProjet = wPro : Gl_Saisie_Projet_Done = 1
                       Gl_Tmp_Pro_Carte = wMap : Gl_Saisie_Carte_Done = 1
                       Gl_Tmp_Pro_LargeurBmpIn = 40 : Gl_Tmp_Pro_HauteurBmpIn = 30
@@ -95,20 +101,33 @@ Public Class ProjectTests
                       wDlg.LatMparPixel.Text = "2" : wDlg.LonMparPixel.Text = "2"
                       Gl_Tmp_Pro_Dir_Compilation = Sys_AddSlashDir(wAlps)
                       CallPrivate(wDlg, "Sp_Pro_Charge_lboxAirport")
-                      wDlg.LBox_Airport.SelectedIndex = 0
+                      wDlg.LBox_Airport.SelectedIndex = Airport
                       CallPrivate(wDlg, "LBox_Airport_Click", wDlg, EventArgs.Empty)
-                      CallPrivate(wDlg, "Cmd_check_Click", wDlg.Cmd_check, EventArgs.Empty)
                       CallPrivate(wDlg, "Cmd_Ok_Click", wDlg.Cmd_Ok, EventArgs.Empty)
                     End Sub)
-    CallPrivate(wFrm, "Cmd_New_Click", wFrm.Cmd_New, EventArgs.Empty)
+    ' No message box shows on the way, not even from the greyed fields as the dialog closes.
+    Assert.Empty(WithMessageBoxes(Sub() CallPrivate(wFrm, "Cmd_New_Click", wFrm.Cmd_New, EventArgs.Empty)))
     Return wPro
   End Function
 
+  ' OK on an empty dialog gives error 9 and keeps it open; Cancel then closes it with no message.
+  ' A second File > New from another scenery folder gets that folder's chosen airport, and a click
+  ' on the first dialog's list before the folder is chosen reads nothing.
   <Fact>
   Public Sub FileNewShowsMapAndMainRunwayOfTheChosenAirport()
     Dim wFrm As AptCndrX.Frm = MainForm()
-    Dim wPro As String = NewProject(wFrm)
     Dim wDlg As AptCndrX.Frm_PPro = AptCndrX.My.MyProject.Forms.Frm_PPro
+    Gl_FlProCharge = 0
+    WhenShown(wDlg, Sub()
+                      CallPrivate(wDlg, "Cmd_Ok_Click", wDlg.Cmd_Ok, EventArgs.Empty)
+                      CallPrivate(wDlg, "Cmd_Cancel_Click", wDlg.Cmd_Cancel, EventArgs.Empty)
+                    End Sub)
+    Dim wBoxes As List(Of String) = WithMessageBoxes(Sub() CallPrivate(wFrm, "Cmd_New_Click", wFrm.Cmd_New, EventArgs.Empty))
+    Assert.Equal(1, wBoxes.Count)
+    Assert.Contains("(9)", wBoxes(0))
+    Assert.Equal(0, Gl_FlProCharge)
+
+    Dim wPro As String = NewProject(wFrm)
     ' The list holds the two whole records; the 10 trailing bytes are skipped.
     Assert.Equal(2, wDlg.LBox_Airport.Items.Count)
     Assert.Equal("Otherfield", wDlg.LBox_Airport.Items(1))
@@ -123,6 +142,11 @@ Public Class ProjectTests
     ' The shown bitmap is 32-bit, which Mono's PictureBox draws.
     Assert.Same(Gl_Bitmap_PicMod, wFrm.Pic.Image)
     Assert.Equal(PixelFormat.Format32bppRgb, wFrm.Pic.Image.PixelFormat)
+
+    NewProject(wFrm, 1)
+    Assert.Null(mStaleClick)
+    Assert.Equal("Otherfield", Gl_Pro_Airport)
+    Assert.Equal(180.0, CDbl(Gl_TbPiste(Sais_TbRt(1).PtrDescr).Dir))
   End Sub
 
   <Fact>
