@@ -57,8 +57,17 @@ Public Class Frm_CLL1
         e.Cancel = True
     End Sub
 
+    ''' <summary>
+    ''' Enter checks only the field it is pressed in, as Frm_PPro's fields do, so an empty other field
+    ''' gives no error.
+    ''' </summary>
     Private Sub Txt_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Txt_Lat.KeyDown, Txt_Lon.KeyDown
-        If e.KeyCode = Keys.Enter Then Me.ValidateChildren()
+        If e.KeyCode <> Keys.Enter Then Exit Sub
+        If sender Is Txt_Lat Then
+            Call Txt_Lat_Validating(sender, New System.ComponentModel.CancelEventArgs())
+        Else
+            Call Txt_Lon_Validating(sender, New System.ComponentModel.CancelEventArgs())
+        End If
     End Sub
 
     Private Sub Cmd_Close_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cmd_Close.Click

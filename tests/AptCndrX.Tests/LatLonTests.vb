@@ -7,6 +7,10 @@ Public Class LatLonTests
     Dim wForm As AptCndrX.Frm_CLL1 = AptCndrX.My.MyProject.Forms.Frm_CLL1
     wForm.Show()
     wForm.Txt_Lat.Text = "45.5125"
+    ' Enter in the latitude checks it alone: the empty longitude gives no error.
+    Dim wEnter As Reflection.MethodInfo = GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+    Assert.Empty(WithMessageBoxes(Sub() wEnter.Invoke(wForm.Txt_Lat, {New KeyEventArgs(Keys.Enter)})))
+    Assert.Equal("N45:30:45.0000", wForm.L_LatDms.Text)
     wForm.Txt_Lon.Text = "E006:30:00"
     Assert.True(wForm.ValidateChildren())
     Assert.Equal({"45.5125", "N45:30:45.0000", "N45*30.7500'"}, {wForm.L_LatDec.Text, wForm.L_LatDms.Text, wForm.L_LatMil.Text})
