@@ -102,6 +102,7 @@ Partial Module Api_Sp
 					Else
 						Ix = I + 1
 					End If
+					If Ape_TbRt(J).NbPts = 2 And I = P2 Then Exit For
 					Api_InterSeg_Y(Ape_TbRtPt(I).X, Ape_TbRtPt(I).Y, Ape_TbRtPt(Ix).X, Ape_TbRtPt(Ix).Y, X, Dy, flint, IntX, IntY)
 					' Api_InterSeg_Y codes: 0 parallel, 1 line outside the edge, 2 crossing inside
 					' the edge, 3 through an endpoint. Only 2 and 3 count as hits.
@@ -557,6 +558,7 @@ Partial Module Api_Sp
 
 			Dim bmap As System.Drawing.Bitmap = New System.Drawing.Bitmap(TexNom.Replace("\", "/"))
 			IbmpWDim = bmap.Width
+			bmap.Dispose()
 			bmap = Nothing
 
 			' *** creation du tableau gauche droite *******************************
