@@ -239,6 +239,7 @@ Partial Module Api_Sp
                         'Forcé uniquement sur des feuillus
                         randArbre = Rnd() * Api_NbFeuillusBase
                         If randArbre > (Api_NbFeuillusBase - 1) Then randArbre = Api_NbFeuillusBase - 1
+                        If randArbre < 0 Then randArbre = 0
                     ElseIf Gl_TbForet(PtrDescr).Chk_Coniferes = True And Gl_TbForet(PtrDescr).PC_Coniferes = 100 Then
                         'Forcé uniquement sur des coniferes
                         randArbre = Rnd() * Api_NbConiferesBase
@@ -250,7 +251,7 @@ Partial Module Api_Sp
                     ElseIf nfeui = 0 And nconif = 0 Then
                         'Premier arbre
                         randArbre = System.Math.Round(Rnd() * (Api_Jmax_TbArbres + 1), 0) - 1
-                        If randArbre > (Api_Jmax_TbArbres - 1) Then randArbre = Api_Jmax_TbArbres - 1
+                        If randArbre > Api_Jmax_TbArbres Then randArbre = Api_Jmax_TbArbres
                         If randArbre < 0 Then randArbre = 0
                     Else
                         ' Each count is divided by its target share. With 60 % broadleaf, 40 %
@@ -258,7 +259,7 @@ Partial Module Api_Sp
                         ' next.
                         Pc = (nconif / Gl_TbForet(PtrDescr).PC_Coniferes) * 100
                         Ph = (nfeui / Gl_TbForet(PtrDescr).Pc_Feuillus) * 100
-                        If Ph > (Pc) Then
+                        If Ph > (Pc) And Api_NbConiferesBase > 0 Then
                             'Coniferes
                             randArbre = System.Math.Round(Rnd() * Api_NbConiferesBase, 0) - 1
                             If randArbre > (Api_NbConiferesBase - 1) Then randArbre = Api_NbConiferesBase - 1
