@@ -35,7 +35,7 @@ Module CONSTANT
     Public Const SRCPAINT = &HEE0086    '   ( DWORD ) dest = source OR dest
     Public Const MERGECOPY = &HC000CA   '(DWORD) dest = (source AND pattern) 
     Public Const MERGEPaint = &HBB0226  '(DWORD) dest = (NOT source) OR dest   
-    Public Const SRCAND = &HC8800C6      '(DWORD) dest = source AND dest
+    Public Const SRCAND = &H8800C6      '(DWORD) dest = source AND dest
     'Declaration Const Couleur Windows
     '  *** Windows Default Colours
     Public Const BLACK = &H0
