@@ -34,6 +34,10 @@ Partial Public Class Frm
         ' take Pic's size after placement rather than lRect.
         PInit_PlacerCtrlsSurFrm()
 
+        If Gl_Graphics_Bitmap_PicMod IsNot Nothing Then Gl_Graphics_Bitmap_PicMod.Dispose()
+        If Gl_Bitmap_PicOr IsNot Nothing Then Gl_Bitmap_PicOr.Dispose()
+        If Gl_Bitmap_PicMod IsNot Nothing Then Gl_Bitmap_PicMod.Dispose()
+
         Gl_Bitmap_PicOr = New Bitmap(Pic.ClientRectangle.Width, Pic.ClientRectangle.Height, Imaging.PixelFormat.Format24bppRgb)
         Gl_Bitmap_PicMod = New Bitmap(Pic.ClientRectangle.Width, Pic.ClientRectangle.Height, Imaging.PixelFormat.Format32bppRgb)
 
