@@ -82,20 +82,21 @@ Partial Public Class Frm
                     PtrStop = DebBcle
                 Else
                     DebBcle = Sais_RtPtrEnCours + 1
+                    PtrStop = DebBcle
                 End If
             End If
 
             ' Routes with NbPts = 0 are skipped. The search wraps from Sais_JMaxRt to 1 and stops
-            ' when the wrap lands on PtrStop.
+            ' when it comes back to PtrStop.
             I = DebBcle
             Do
                 If Sais_TbRt(I).NbPts Then Exit Do
                 If I = Sais_JMaxRt Then
                     I = 1
-                    If I = PtrStop Then Exit Sub
                 Else
                     I = I + 1
                 End If
+                If I = PtrStop Then Exit Sub
             Loop
 
             ' The selection is emptied first, so the tabbed-to route ends up as the only one
