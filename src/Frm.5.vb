@@ -675,7 +675,10 @@ SuitZoom:
         Call PSais_Init_Flags()
         Frm_PPro.ShowDialog()    '--- Création nom de fichier new
         ' Nothing more happens unless the dialog set Gl_FlOkNewPro.
-        If Gl_FlOkNewPro = 0 Then Exit Sub
+        If Gl_FlOkNewPro = 0 Then
+            Gl_FlFrm_NewEnCreation = 0
+            Exit Sub
+        End If
         '
         '----- Attention: les fichiers sont charges par cette s/prg
         '
@@ -688,6 +691,7 @@ SuitZoom:
             wkey = 34
             ' An existing file is never overwritten: error 34 is shown and nothing is created.
             Gl_ResFicerr = AffErreur(wkey)
+            Gl_FlFrm_NewEnCreation = 0
             Exit Sub
         End If
         '------ Charg-Maj moniteur 14/03/2006
