@@ -283,6 +283,7 @@ Partial Public Class Frm
     ExistO = False
     ExistS = False
     ExistG = False
+    Try
 
     ' Test si apo.cx, aps.cx et apg.cx doivent etre compiles
     If Gl_Api.Chk_Gen_Objets Or Gl_Api.Chk_Gen_Foret Then
@@ -519,6 +520,9 @@ Partial Public Class Frm
 
     End If
 
+    Finally
+    FileClose(Gl_NbFicLog)
+
     ' Ferme les fichiers .cx
     If ExistO Then FileClose(g_NbFicO)
     If ExistS Then FileClose(g_NbFicS)
@@ -535,6 +539,7 @@ Partial Public Class Frm
 
     System.Windows.Forms.Application.UseWaitCursor = False
     System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
+    End Try
 
   End Sub
 
