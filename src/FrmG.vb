@@ -1,10 +1,12 @@
 Public Class FrmG
+    Private Lang_Origine As String
 
 
     Private Sub FrmG_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
     End Sub
     Private Sub FrmG_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        Lang_Origine = Gl_Ini_Language
 
         ' Any value other than "US" selects French, and checking the button fires its handler, so
         ' an unknown value becomes "FR".
@@ -42,6 +44,7 @@ Public Class FrmG
     End Sub
 
     Private Sub Cmd_Cancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cmd_Cancel.Click
+        Gl_Ini_Language = Lang_Origine
         Me.Close()
 
     End Sub
