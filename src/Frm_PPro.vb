@@ -454,8 +454,8 @@ TestFic:
 
     ''' <summary>
     ''' Copies one texture from the resource Textures_DDS folder into World\Textures of the scenery
-    ''' folder. A missing source file is skipped silently. The target folder must already exist, or
-    ''' File.Copy throws.
+    ''' folder. A missing source file is skipped silently. The target folder is created when it is
+    ''' missing.
     ''' </summary>
     Private Sub CopyTextureDDS(ByRef TextDDS As String)
         Dim TextSaveF As String
@@ -467,6 +467,7 @@ TestFic:
                 ' scenery folder are lost on each OK.
                 System.IO.File.Delete(TextSaveT)
             End If
+            System.IO.Directory.CreateDirectory(System.IO.Path.GetDirectoryName(TextSaveT))
             System.IO.File.Copy(TextSaveF, TextSaveT, True)
         End If
 
@@ -1122,7 +1123,7 @@ TestFic:
 TestFic:
 
         If Directory.Exists(Gl_Tmp_Pro_Dir_Compilation) Then
-            FolderBD.SelectedPath = Gl_Pro_Dir_Compilation
+            FolderBD.SelectedPath = Gl_Tmp_Pro_Dir_Compilation
         Else
             FolderBD.SelectedPath = Base_Path
         End If
@@ -1157,6 +1158,7 @@ TraiteReponse:
         ' reloaded.
         Gl_Tmp_Pro_Airport = ""
         Gl_Tmp_Pro_Airport_Dir = 0
+        Gl_Piste_Apt_Bl = False
         Call Sp_Pro_Charge_lboxAirport()
     End Sub
 
