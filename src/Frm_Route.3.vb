@@ -80,6 +80,7 @@ Partial Public Class Frm_Route
 				End If
 				
 				g.DrawLines(PenR, tbPoint)
+				PenR.Dispose()
 			End If
 		Next iz
 		
@@ -136,6 +137,7 @@ Partial Public Class Frm_Route
                 ' The whole texture is stretched to the picture, so its aspect ratio is not kept.
                 wPicBitmap_Graphics.DrawImage(S_Park_Bmp_Texture, New Rectangle(0, 0, S_Park_Pic.ClientRectangle.Width, S_Park_Pic.ClientRectangle.Height), New Rectangle(0, 0, wLargeur, wHauteur), GraphicsUnit.Pixel)
 
+                If S_Park_Pic.Image IsNot Nothing Then S_Park_Pic.Image.Dispose()
                 S_Park_Pic.Image = wPicBitmap
                 S_Park_Pic.Focus()
                 ' The preview holds its own pixels. Disposing the source also releases the lock a
@@ -143,8 +145,9 @@ Partial Public Class Frm_Route
                 S_Park_graphics_Texture.Dispose()
                 S_Park_Bmp_Texture.Dispose()
 
-                ' Only the references are dropped. wPicBitmap is still shown by S_Park_Pic and
-                ' must stay alive.
+                ' wPicBitmap is still shown by S_Park_Pic and must stay alive, so only its
+                ' reference is dropped.
+                wPicBitmap_Graphics.Dispose()
                 wPicBitmap_Graphics = Nothing
                 wPicBitmap = Nothing
             End If
@@ -600,7 +603,7 @@ Partial Public Class Frm_Route
 		
 		' Quand avec le DirListBox, on sélectionne un fichier => verif si fichier DX
 		' Si oui le projeter ...
-        If S_Objet_FileList.Items.Count = 0 Then
+        If S_Objet_FileList.Items.Count = 0 OrElse S_Objet_FileList.SelectedIndex < 0 Then
             Exit Sub
         End If
 
