@@ -83,12 +83,14 @@ Partial Public Class Frm_Route
                                           S_Park_Pic.ClientRectangle.Height),
                                           New Rectangle(0, 0, LargeurTexturePiste, HauteurTexturePiste), GraphicsUnit.Pixel)
 
+            If S_Park_Pic.Image IsNot Nothing Then S_Park_Pic.Image.Dispose()
             S_Park_Pic.Image = wPicBitmap
             S_Park_Pic.Focus()
             S_Park_graphics_Texture.Dispose()
             S_Park_Bmp_Texture.Dispose()
-            ' The preview image stays referenced by S_Park_Pic.Image; only the form-level
-            ' variables are cleared.
+            ' The preview image stays referenced by S_Park_Pic.Image; its Graphics is disposed and
+            ' the form-level variables are cleared.
+            wPicBitmap_Graphics.Dispose()
             wPicBitmap_Graphics = Nothing
             wPicBitmap = Nothing
 
