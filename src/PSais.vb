@@ -112,12 +112,14 @@ Module PSais
             ' routines clear it. Bitmap.Clone with a rectangle throws OutOfMemoryException when
             ' the rectangle is outside the source, so Gl_Bitmap_PicMod must be at least the client
             ' size of Pic.
+            If Gl_Bitmap_PicOr IsNot Nothing Then Gl_Bitmap_PicOr.Dispose()
             Gl_Bitmap_PicOr = Gl_Bitmap_PicMod.Clone(New Rectangle(0, 0, Frm.Pic.ClientRectangle.Width, Frm.Pic.ClientRectangle.Height), Imaging.PixelFormat.Format24bppRgb)
             Gl_blClone_PicMod_Fait = True
             Frm.Pic.image = Gl_Bitmap_PicMod
         Else
             PSais_Aff_Non_Selectionnees_Ttes_Crb()
             Psais_Aff_Tous_Objets()
+            If Gl_Bitmap_PicOr IsNot Nothing Then Gl_Bitmap_PicOr.Dispose()
             Gl_Bitmap_PicOr = Gl_Bitmap_PicMod.Clone(New Rectangle(0, 0, Frm.Pic.ClientRectangle.Width, Frm.Pic.ClientRectangle.Height), Imaging.PixelFormat.Format24bppRgb)
             Gl_blClone_PicMod_Fait = True
             Frm.Pic.image = Gl_Bitmap_PicMod
@@ -232,10 +234,10 @@ Module PSais
 
         ' In these cases the visible area starts past the bitmap's far edge, or the map would
         ' start past the Pic's far edge, so nothing of the map is in view.
-        If LCopieBitmap_Xstar > Gl_Pro_LargeurBmpIn - 1 Then Exit Sub
-        If LCopieBitmap_Ystar > Gl_Pro_HauteurBmpIn - 1 Then Exit Sub
-        If LCopieClientArea_Xstar > Frm.Pic.ClientRectangle.Width - 1 Then Exit Sub
-        If LCopieClientArea_Ystar > Frm.Pic.ClientRectangle.Height - 1 Then Exit Sub
+        If LCopieBitmap_Xstar > Gl_Pro_LargeurBmpIn - 1 Then Gl_Graphics_Bitmap_PicMod.Clear(Frm.Pic.BackColor) : Exit Sub
+        If LCopieBitmap_Ystar > Gl_Pro_HauteurBmpIn - 1 Then Gl_Graphics_Bitmap_PicMod.Clear(Frm.Pic.BackColor) : Exit Sub
+        If LCopieClientArea_Xstar > Frm.Pic.ClientRectangle.Width - 1 Then Gl_Graphics_Bitmap_PicMod.Clear(Frm.Pic.BackColor) : Exit Sub
+        If LCopieClientArea_Ystar > Frm.Pic.ClientRectangle.Height - 1 Then Gl_Graphics_Bitmap_PicMod.Clear(Frm.Pic.BackColor) : Exit Sub
 
         LCopieBitmap_Lsource = Gl_Pro_LargeurBmpIn - LCopieBitmap_Xstar
         ' Limits the source width to what fits between the destination start and the Pic's right
@@ -260,9 +262,9 @@ Module PSais
         LCopieClientArea_HdestInPx = LCopieBitmap_Hsource * Sais_CoeffZoom
 
 
-        ' Clears to the Pic background only when the map does not cover the whole client area. A
-        ' full cover is overwritten by DrawImage anyway.
-        If LCopieClientArea_Xstar <> 0 Or LCopieClientArea_Ystar <> 0 Or LCopieClientArea_LdestInPx < Frm.Pic.ClientRectangle.Width - 1 Or LCopieClientArea_HdestInPx < Frm.Pic.ClientRectangle.Height - 1 Then
+        ' Clears to the Pic background when the map is hidden or does not cover the whole client
+        ' area. A full cover is overwritten by DrawImage anyway.
+        If Sais_FlBmp_Aff = 0 Or LCopieClientArea_Xstar <> 0 Or LCopieClientArea_Ystar <> 0 Or LCopieClientArea_LdestInPx < Frm.Pic.ClientRectangle.Width - 1 Or LCopieClientArea_HdestInPx < Frm.Pic.ClientRectangle.Height - 1 Then
 
             Gl_Graphics_Bitmap_PicMod.Clear(Frm.Pic.BackColor)
         End If
@@ -1879,7 +1881,7 @@ suiv:
         If Sais_InhibitMove_Termine = 0 Then Exit Sub       'si div par 0 dc erreur DX, on force ici
 
         If Sais_JNbTbSelLigMult <> 1 Then Exit Sub
-        If Sais_JMaxTbSelPtsMult = 0 Then Exit Sub
+        If Sais_RtPt_Fl_EnCours = 1 And Sais_JMaxTbSelPtsMult = 0 Then Exit Sub
 
         Dim jTb As Integer
 
@@ -1903,6 +1905,7 @@ suiv:
 
             If Sais_RtPtrEnCours <> Sais_JMaxRt Then
                 JCrb = Sais_RtPtrEnCours + 1
+                jTb = JCrb
             Else
                 JCrb = 1
                 jTb = JCrb
@@ -1914,12 +1917,10 @@ suiv:
             If Sais_TbRt(JCrb).NbPts Then GoTo AjtCrb
             If JCrb = Sais_JMaxRt Then
                 JCrb = 1
-                If JCrb = jTb Then
-                    Exit Sub
-                End If
             Else
                 JCrb = JCrb + 1
             End If
+            If JCrb = jTb Then Exit Sub
         Loop
 
 AjtCrb:
@@ -2561,9 +2562,9 @@ Fin:
         '---------------------affichage rectangle et cadre de l'objet--------------------------
 
         If blSelected = True Then
-            penObj = New Pen(Color.Red, 1)
+            penObj = PenBase_Red
         Else
-            penObj = New Pen(Color.White, 1)
+            penObj = PenBase_White
         End If
 
         XBr3 = Sais_TbS_Objet(PtrObj).PosXBmp        'position de l'objet ds le bmp
