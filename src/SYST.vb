@@ -56,8 +56,8 @@ Module SYST
                 ' Chemin gets a trailing backslash and stays "" when the key or value cannot be
                 ' read.
                 Chemin = Value & "\"
-                Code = RegCloseKey(hkresult)
             End If
+            Code = RegCloseKey(hkresult)
         End If
     End Sub
 #End Region
@@ -558,7 +558,7 @@ Module SYST
         CoeffB = 0
         If X1 = X2 Then
             ' C'EST PARALLELE AUX Y
-            CoeffB = (Y2 - Y1) / 2
+            CoeffB = (Y2 + Y1) / 2
         ElseIf Y1 = Y2 Then
             ' C'EST PARALLELE AUX X
         Else
@@ -623,13 +623,13 @@ Module SYST
     ''' </summary>
     Function GetBValue(ByRef Clr As Integer) As Short
         Dim temp As Long
-        temp = CV_Dble_CLng(Clr / 65536)
+        temp = Clr \ 65536
         GetBValue = CShort(temp And 255)
     End Function
 
     Function GetGValue(ByRef Clr As Integer) As Short
         Dim temp As Long
-        temp = CV_Dble_CLng(Clr / 256)
+        temp = Clr \ 256
         GetGValue = CShort(temp And 255)
     End Function
 
@@ -1106,9 +1106,9 @@ Module SYST
         Dim CoeffA, CoeffB As Double
 
         Call Mth_CalcPente(X1, Y1, X2, Y2, CoeffA, CoeffB)
-        ' 0,0 from Mth_CalcPente means vertical (or y = 0), so the perpendicular is the horizontal
+        ' A vertical line gives a perpendicular that is the horizontal
         ' line through the point.
-        If CoeffA = 0 And CoeffB = 0 Then
+        If X1 = X2 Then
             CoeffAperp = 0
             CoeffBperp = YPt
         ElseIf CoeffA = 0 Then
