@@ -47,8 +47,8 @@ Suite:
             End If
             lonDegre = Val(Mid(WWin, deb + 1, i - 1 - deb))
             deb = i
-            ' Only the magnitude of the degrees is checked, so Val output up to 180 passes.
-            If Math.Abs(lonDegre) > 180 Then
+            ' Degrees must be 0 to 180; the sign comes only from the letter.
+            If (lonDegre < 0) Or (Math.Abs(lonDegre) > 180) Then
                 GoTo Err0
             End If
             ' A trailing colon leaves no field to read after it and is rejected.
@@ -132,7 +132,7 @@ Suite:
             End If
             lonDegre = Val(Mid(WWin, deb + 1, i - 1 - deb))
             deb = i
-            If Math.Abs(lonDegre) > 90 Then
+            If (lonDegre < 0) Or (Math.Abs(lonDegre) > 90) Then
                 GoTo Err0
             End If
             If (i = lgw) Then
@@ -435,7 +435,7 @@ Suite:
 
             ' The west point must lie west of and above the east point, both in degrees and in
             ' pixels. Otherwise the scale below would be zero, negative or a division by zero.
-            If ((LonLePtOuest >= lontgPtEst) Or (xO = XE)) Then
+            If ((LonLePtOuest >= lontgPtEst) Or (xO >= XE)) Then
                 ResBool = False
             ElseIf (Yo = Ye) Then
                 ResBool = False
@@ -714,7 +714,7 @@ Suite:
         UTMx = CDbl(k0 * N * a * (A2 + (1 - T + C) * A2 * A2 * A2 / 6 + (5 - 18 * T + T * T + 72 * C - 58 * eccPrimeSquared) * A2 * A2 * A2 * A2 * A2 / 120))
 
         ' Ajouter pour adapter par rapport a 180°
-        UTMx = UTMx + lonOrigin * 110946.258 * Math.Cos(LatRad)
+        UTMx = UTMx + lonOrigin * 111319.491 * Math.Cos(LatRad)
 
         UTMy = CDbl(k0 * a * (M + N * Math.Tan(LatRad) * (A2 * A2 / 2 + (5 - T + 9 * C + 4 * C * C) * A2 * A2 * A2 * A2 / 24 + (61 - 58 * T + T * T + 600 * C - 330 * eccPrimeSquared) * A2 * A2 * A2 * A2 * A2 * A2 / 720)))
     End Sub
@@ -756,11 +756,11 @@ Suite:
 
 
         ' Crossing the equator flips the letter. Example: northing 5,000,000 moved by -6,000,000
-        ' gives -1,000,000, which is written as S with 9,000,000.
+        ' gives -1,000,000, which is written as M with 9,000,000.
         If northing >= 0 Then
             ZoneLetter = "N"
         Else
-            ZoneLetter = "S"
+            ZoneLetter = "M"
             northing = northing + 10000000
         End If
 
