@@ -136,6 +136,18 @@ Public Class CompileTests
       Assert.Equal(4, System.Text.RegularExpressions.Regex.Matches(wMesh, "3; \d, \d, \d;").Count)
       Assert.Contains("{Texture_000}", wTrees(I))
     Next
+
+    ' With no leafy model in the parameters file, the all-leafy forest takes the conifer.
+    Dim wParam As String = Base_Param
+    Base_Param = Path.Combine(wDir, "Param.ini")
+    File.WriteAllText(Base_Param, File.ReadAllText(wParam).Replace("0=Feuillu1.x", ""))
+    Try
+      Compile(Foret:=True)
+    Finally
+      Base_Param = wParam
+    End Try
+    Assert.Contains("// Auto Conifere1.x", Cx(wDir, "O"))
+    Assert.DoesNotContain("// Auto Feuillu1.x", Cx(wDir, "O"))
   End Sub
 
   <Fact>

@@ -11,6 +11,7 @@ Public Class ProjectTests
   Private mRoots As New List(Of String)
   Private mParam As String
   Private mStaleClick As Exception
+  Private mOkError As Exception
 
   ' Each test ends with no project loaded, as File > Close leaves the main form, the parameters
   ' file it had, and its temp folder removed.
@@ -79,10 +80,12 @@ Public Class ProjectTests
   ' File > New as the toolbar button runs it, with the dialog filled as the user fills it: project
   ' name, map, centre pixel 20x15 at 46.5 N 7.5 E and 2 m per pixel, the scenery folder, then a
   ' click on the given airport and OK. Returns the project file name. A click on the list that an
-  ' earlier dialog left comes first; what it throws is kept in mStaleClick.
-  Private Function NewProject(ByVal wFrm As AptCndrX.Frm, Optional ByVal Airport As Integer = 0) As String
+  ' earlier dialog left comes first; what it throws is kept in mStaleClick. Without Textures the
+  ' scenery folder has no World/Textures folder.
+  Private Function NewProject(ByVal wFrm As AptCndrX.Frm, Optional ByVal Airport As Integer = 0, Optional ByVal Textures As Boolean = True) As String
     Dim wMap As String = ""
     Dim wAlps As String = MakeScenery(wMap)
+    If Not Textures Then Directory.Delete(Path.Combine(wAlps, "World"), True)
     Dim wPro As String = Path.Combine(Path.GetDirectoryName(wMap), "test.CdX")
     Dim wDlg As AptCndrX.Frm_PPro = AptCndrX.My.MyProject.Forms.Frm_PPro
     Gl_FlProCharge = 0
@@ -103,16 +106,20 @@ Public Class ProjectTests
                       CallPrivate(wDlg, "Sp_Pro_Charge_lboxAirport")
                       wDlg.LBox_Airport.SelectedIndex = Airport
                       CallPrivate(wDlg, "LBox_Airport_Click", wDlg, EventArgs.Empty)
-                      CallPrivate(wDlg, "Cmd_Ok_Click", wDlg.Cmd_Ok, EventArgs.Empty)
+                      mOkError = Record.Exception(Sub() CallPrivate(wDlg, "Cmd_Ok_Click", wDlg.Cmd_Ok, EventArgs.Empty))
+                      If mOkError IsNot Nothing Then wDlg.Close()
                     End Sub)
-    ' No message box shows on the way, not even from the greyed fields as the dialog closes.
+    ' No message box shows on the way, not even from the greyed fields as the dialog closes, and
+    ' OK throws nothing.
     Assert.Empty(WithMessageBoxes(Sub() CallPrivate(wFrm, "Cmd_New_Click", wFrm.Cmd_New, EventArgs.Empty)))
+    Assert.Null(mOkError)
     Return wPro
   End Function
 
   ' OK on an empty dialog gives error 9 and keeps it open; Cancel then closes it with no message.
   ' A second File > New from another scenery folder gets that folder's chosen airport, and a click
-  ' on the first dialog's list before the folder is chosen reads nothing.
+  ' on the first dialog's list before the folder is chosen reads nothing. That folder has no
+  ' World/Textures yet: OK makes it and copies the textures into it.
   <Fact>
   Public Sub FileNewShowsMapAndMainRunwayOfTheChosenAirport()
     Dim wFrm As AptCndrX.Frm = MainForm()
@@ -143,8 +150,9 @@ Public Class ProjectTests
     Assert.Same(Gl_Bitmap_PicMod, wFrm.Pic.Image)
     Assert.Equal(PixelFormat.Format32bppRgb, wFrm.Pic.Image.PixelFormat)
 
-    NewProject(wFrm, 1)
+    NewProject(wFrm, 1, False)
     Assert.Null(mStaleClick)
+    Assert.True(File.Exists(Path.Combine(mRoots(mRoots.Count - 1), "Sim", "Landscapes", "Alps", "World", "Textures", "Pistes1.dds")))
     Assert.Equal("Otherfield", Gl_Pro_Airport)
     Assert.Equal(180.0, CDbl(Gl_TbPiste(Sais_TbRt(1).PtrDescr).Dir))
   End Sub
@@ -282,7 +290,8 @@ Public Class ProjectTests
   End Sub
 
   ' Centre mode: the corners are the map's first and last pixels, and the centre pixel maps back
-  ' to the centre's latitude and longitude.
+  ' to the centre's latitude and longitude, south of the equator too, where the origin's zone
+  ' letter is a southern one.
   <Fact>
   Public Sub CentreModeGeoreferencingPutsTheCentrePixelAtTheCentrePosition()
     Gl_Tmp_Pro_Chk_CenterCadrage = True
@@ -300,6 +309,14 @@ Public Class ProjectTests
     Sp_LatLonRefPixel(200, 150, Gl_Tmp_Pro_UTMxOrig, Gl_Tmp_Pro_UTMyOrig, Gl_Tmp_Pro_UTMzoneOrig, Gl_Tmp_Pro_HauteurBmpIn, Gl_Tmp_Pro_LatMparPixel, Gl_Tmp_Pro_LonMparPixel, wLat, wLon)
     Assert.Equal(46.5, wLat, 6)
     Assert.Equal(7.5, wLon, 6)
+
+    Gl_Tmp_Pro_LatDecCenterTrack = -33.9 : Gl_Tmp_Pro_LonDecCenterTrack = 18.4
+    Assert.True(Com_CalcDimBmp_Center())
+    Assert.Equal("34M", Gl_Tmp_Pro_UTMzoneOrig)
+    Assert.True(Gl_Tmp_Pro_LatDecPtOuest > -33.9 And Gl_Tmp_Pro_LatDecPtEst < -33.9)
+    Sp_LatLonRefPixel(200, 150, Gl_Tmp_Pro_UTMxOrig, Gl_Tmp_Pro_UTMyOrig, Gl_Tmp_Pro_UTMzoneOrig, Gl_Tmp_Pro_HauteurBmpIn, Gl_Tmp_Pro_LatMparPixel, Gl_Tmp_Pro_LonMparPixel, wLat, wLon)
+    Assert.Equal(-33.9, wLat, 6)
+    Assert.Equal(18.4, wLon, 6)
   End Sub
 
   <Fact>
