@@ -1,4 +1,0 @@
-Partial Class Frm
-    Inherits System.Windows.Forms.Form
-
-End Class
