@@ -141,7 +141,7 @@ Module CONSTANT
     Public Const EnServ As Short = 1
     Public Const DsActif As Short = 0
 
-    ' Gl_TreeDX(i).PtrMotsReserves values, named by the data that each branch of Api_Sp.2.vb copies.
+    ' Gl_TreeDX(i).PtrMotsReserves values, named by the data that each branch of Api_Sp.ObjectTables.vb copies.
     Public Enum STR_TE
         reference = 1
         frame = 1
