@@ -46,12 +46,12 @@ Partial Module Api_Sp
         Dim RandY As Double
         Dim Surfxmin As Double
         Dim Surfxmax As Double
-        Dim SurfymaxS As Double
-        Dim SurfymaxI As Double
-        Dim CoupeYmaxS As Double
-        Dim CoupeYminI As Double
-        Dim Surfymax As Double
-        Dim surfymin As Double
+        Dim SurfyHaut As Double
+        Dim SurfyBas As Double
+        Dim CoupeY As Double
+        Dim CoupeYFin As Double
+        Dim SurfxGauche As Double
+        Dim SurfxDroit As Double
         Dim RandHaut As Double
         Dim SensX As Double
         Dim SensY As Double
@@ -202,35 +202,35 @@ Partial Module Api_Sp
             End Select
             PtrTreeDX = Apa_TbRt(j).PtrDeb
             PtrFinDX = Apa_TbRt(j).PtrFin
-            SurfymaxS = -9999999999999
-            SurfymaxI = 9999999999999
+            SurfyHaut = -9999999999999
+            SurfyBas = 9999999999999
             Surfxmin = 9999999999999
             Surfxmax = -9999999999999
             For k = PtrTreeDX To PtrFinDX
                 If Apa_TbRtPt(k).X < Surfxmin Then Surfxmin = Apa_TbRtPt(k).X
                 If Apa_TbRtPt(k).X > Surfxmax Then Surfxmax = Apa_TbRtPt(k).X
-                If Apa_TbRtPt(k).Y < SurfymaxI Then SurfymaxI = Apa_TbRtPt(k).Y
-                If Apa_TbRtPt(k).Y > SurfymaxS Then SurfymaxS = Apa_TbRtPt(k).Y
+                If Apa_TbRtPt(k).Y < SurfyBas Then SurfyBas = Apa_TbRtPt(k).Y
+                If Apa_TbRtPt(k).Y > SurfyHaut Then SurfyHaut = Apa_TbRtPt(k).Y
             Next k
             X = Surfxmin
             ' An area with no width is skipped.
             If X >= Surfxmax Then Continue For
             ' Rows start half a spacing above the lowest point and stop half a spacing below the
             ' highest.
-            CoupeYmaxS = SurfymaxI + Dist / 2
-            CoupeYminI = SurfymaxS - Dist / 2
+            CoupeY = SurfyBas + Dist / 2
+            CoupeYFin = SurfyHaut - Dist / 2
 
             ' An area shorter than one spacing gets no row.
-            If CoupeYminI < CoupeYmaxS Then Continue For
+            If CoupeYFin < CoupeY Then Continue For
 
             Do
-                ' Finds the x extent of the outline along the row y = CoupeYmaxS, then pulls each
+                ' Finds the x extent of the outline along the row y = CoupeY, then pulls each
                 ' end in by half a spacing. A row with no crossing returns 0 for both ends and is
                 ' skipped by the test below.
-                Call Api_Sp_AdrX_Coupe_Poly(j, CoupeYmaxS, Surfymax, surfymin)
-                Surfymax = Surfymax + Dist / 2
-                surfymin = surfymin - Dist / 2
-                If surfymin < Surfymax Then GoTo suiv
+                Call Api_Sp_AdrX_Coupe_Poly(j, CoupeY, SurfxGauche, SurfxDroit)
+                SurfxGauche = SurfxGauche + Dist / 2
+                SurfxDroit = SurfxDroit - Dist / 2
+                If SurfxDroit < SurfxGauche Then GoTo suiv
 
                 '******************
                 Do
@@ -292,8 +292,8 @@ Partial Module Api_Sp
                     Else
                         SensY = 1
                     End If
-                    RandX = Surfymax + Rx * SensX
-                    RandY = CoupeYmaxS + Ry * SensY
+                    RandX = SurfxGauche + Rx * SensX
+                    RandY = CoupeY + Ry * SensY
                     If Api_TbArbres(randArbre).Model = "F" Then
                         Depas = phF_Max - phF_min
                         RandomDensite = Rnd()
@@ -320,13 +320,13 @@ Partial Module Api_Sp
                     End If
                     ' Steps by the mean of Dist and DeltaDist along the row; the same step
                     ' separates rows below.
-                    Surfymax = Surfymax + (DeltaDist + Dist) / 2
-                Loop While Surfymax < surfymin
+                    SurfxGauche = SurfxGauche + (DeltaDist + Dist) / 2
+                Loop While SurfxGauche < SurfxDroit
                 '***********
 
 suiv:
-                CoupeYmaxS = CoupeYmaxS + (DeltaDist + Dist) / 2
-            Loop While CoupeYmaxS < CoupeYminI
+                CoupeY = CoupeY + (DeltaDist + Dist) / 2
+            Loop While CoupeY < CoupeYFin
         Next j
 
         If Api_Jmax_TbCarTree <> -1 Then

@@ -13,7 +13,7 @@ Partial Public Class Frm_Route
     Private Sub Cmd_S_Park_Texture_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cmd_S_Park_Texture.Click
         Dim R_StrTmp As String
         Dim SW_DirFic_Pres As Boolean
-        Dim LargeurTexturePiste, HauteurTexturePiste As Integer
+        Dim LargeurTexturePark, HauteurTexturePark As Integer
         Dim value As String
         Dim FichierTex As FileInfo
         Dim Ext As String
@@ -69,10 +69,10 @@ Partial Public Class Frm_Route
             ' A Bitmap built from a file keeps that file locked until it is disposed, which
             ' happens further down.
             S_Park_Bmp_Texture = New Bitmap(Gl_DirFic_TmpTexture.Replace("\", "/"))
-            LargeurTexturePiste = S_Park_Bmp_Texture.Width
-            HauteurTexturePiste = S_Park_Bmp_Texture.Height
+            LargeurTexturePark = S_Park_Bmp_Texture.Width
+            HauteurTexturePark = S_Park_Bmp_Texture.Height
 
-            S_Park_L_Sizes.Text = Trim(Str(LargeurTexturePiste)) & "x" & Trim(Str(HauteurTexturePiste))
+            S_Park_L_Sizes.Text = Trim(Str(LargeurTexturePark)) & "x" & Trim(Str(HauteurTexturePark))
             wPicBitmap = New Bitmap(S_Park_Pic.ClientRectangle.Width, S_Park_Pic.ClientRectangle.Height, Imaging.PixelFormat.Format32bppRgb)
             wPicBitmap_Graphics = Graphics.FromImage(wPicBitmap)
 
@@ -81,7 +81,7 @@ Partial Public Class Frm_Route
             ' The whole texture is stretched into the preview, so its aspect ratio is not kept.
             wPicBitmap_Graphics.DrawImage(S_Park_Bmp_Texture, New Rectangle(0, 0, S_Park_Pic.ClientRectangle.Width,
                                           S_Park_Pic.ClientRectangle.Height),
-                                          New Rectangle(0, 0, LargeurTexturePiste, HauteurTexturePiste), GraphicsUnit.Pixel)
+                                          New Rectangle(0, 0, LargeurTexturePark, HauteurTexturePark), GraphicsUnit.Pixel)
 
             If S_Park_Pic.Image IsNot Nothing Then S_Park_Pic.Image.Dispose()
             S_Park_Pic.Image = wPicBitmap

@@ -96,7 +96,7 @@ Suite:
     Sub SysFS_Conv_Saisie_Lat(ByRef WIn As String, ByRef LatDec As Double, ByRef FlErr As Integer)
         Dim i As Integer
         Dim lgw As Integer
-        Dim lonDegre, LonMinut, LonSeconde As Double
+        Dim latDegre, LatMinut, LatSeconde As Double
         Dim WErrIn As String
         Dim deb As Integer
         Dim WWin As String
@@ -114,9 +114,9 @@ Err0:
 
 Suite:
 
-        lonDegre = 0
-        LonMinut = 0
-        LonSeconde = 0
+        latDegre = 0
+        LatMinut = 0
+        LatSeconde = 0
 
         ' verif 1er caractère = N ou S
         If (Mid(WWin, 1, 1) <> "N") And ((Mid(WWin, 1, 1) <> "S")) Then
@@ -130,9 +130,9 @@ Suite:
             If (i = 0) Or (i - deb < 2) Then
                 GoTo Err0
             End If
-            lonDegre = Val(Mid(WWin, deb + 1, i - 1 - deb))
+            latDegre = Val(Mid(WWin, deb + 1, i - 1 - deb))
             deb = i
-            If (lonDegre < 0) Or (Math.Abs(lonDegre) > 90) Then
+            If (latDegre < 0) Or (Math.Abs(latDegre) > 90) Then
                 GoTo Err0
             End If
             If (i = lgw) Then
@@ -143,9 +143,9 @@ Suite:
             If (i = 0) Or (i - deb < 2) Then
                 GoTo Err0
             End If
-            LonMinut = Val(Mid(WWin, deb + 1, i - 1 - deb))
+            LatMinut = Val(Mid(WWin, deb + 1, i - 1 - deb))
             deb = i
-            If (LonMinut < 0) Or (Math.Abs(LonMinut) > 60) Then
+            If (LatMinut < 0) Or (Math.Abs(LatMinut) > 60) Then
                 GoTo Err0
             End If
             If (i = lgw) Then
@@ -153,13 +153,13 @@ Suite:
             End If
             ' recup Secondes
             WErrIn = Mid(WWin, deb + 1, lgw - deb)
-            LonSeconde = PVal(WErrIn)
-            If (LonSeconde < 0) Or (Math.Abs(LonSeconde) > 60) Then
+            LatSeconde = PVal(WErrIn)
+            If (LatSeconde < 0) Or (Math.Abs(LatSeconde) > 60) Then
                 GoTo Err0
             End If
         End If
 
-        LatDec = (lonDegre + (LonMinut / 60) + (LonSeconde / 3600)) * 1000000
+        LatDec = (latDegre + (LatMinut / 60) + (LatSeconde / 3600)) * 1000000
         LatDec = CV_Dble_CLng(LatDec)
         LatDec = (LatDec / 1000000)
 
