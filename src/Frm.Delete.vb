@@ -19,8 +19,8 @@ Partial Public Class Frm
 				GoTo L1
 			End If
 			Gl_ResFicerr = AffErreur(20)
-			' A result of 7 cancels the deletion.
-			If Gl_ResFicerr = 7 Then Exit Sub
+			' No cancels the deletion.
+			If Gl_ResFicerr = MsgBoxResult.No Then Exit Sub
 			'boucle le temps de trouve TOUS les Pts sélectionné
 L0:
 			If Sais_JNbTbSelLigMult = 0 Then Exit Sub
@@ -87,7 +87,7 @@ L1:
 					' second confirmation the whole route is deleted instead.
 					If Sais_TbRt(Sais_RtPtrEnCours).NbPts = 1 Then
 						Gl_ResFicerr = AffErreur(20)
-						If Gl_ResFicerr = 7 Then
+						If Gl_ResFicerr = MsgBoxResult.No Then
 							Call psais_aff_tout()
 							Exit Sub
 						End If
@@ -138,7 +138,7 @@ L1:
 		Else
 			If Gl_Obj_Fl_Encours = 0 Then Exit Sub
 			Gl_ResFicerr = AffErreur(20)
-			If Gl_ResFicerr = 7 Then Exit Sub
+			If Gl_ResFicerr = MsgBoxResult.No Then Exit Sub
 			If Sais_JNbTbSelObjMult = 0 Then Exit Sub
 
 			For J = 1 To Sais_JMaxTbSelObjMult
