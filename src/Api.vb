@@ -54,20 +54,20 @@ Module Api
             ' Each mode keeps one TypeObjet, except Planeur, which keeps 1 and 4. Any other ModTrt
             ' value filters nothing.
             If ModTrt = "TextureSol" Then
-                If Sais_TbRt(JRT).TypeObjet <> 5 Then GoTo Suite
+                If Sais_TbRt(JRT).TypeObjet <> TypeObjet.E_TextureSol Then GoTo Suite
             ElseIf ModTrt = "Pistes" Then
-                If Sais_TbRt(JRT).TypeObjet <> 1 Then GoTo Suite
+                If Sais_TbRt(JRT).TypeObjet <> TypeObjet.E_Piste Then GoTo Suite
             ElseIf ModTrt = "Park" Then
-                If Sais_TbRt(JRT).TypeObjet <> 2 Then GoTo Suite
+                If Sais_TbRt(JRT).TypeObjet <> TypeObjet.E_Park Then GoTo Suite
             ElseIf ModTrt = "Planeur" Then
-                If Not (Sais_TbRt(JRT).TypeObjet = 1 Or Sais_TbRt(JRT).TypeObjet = 4) Then GoTo Suite
+                If Not (Sais_TbRt(JRT).TypeObjet = TypeObjet.E_Piste Or Sais_TbRt(JRT).TypeObjet = TypeObjet.E_Planeur) Then GoTo Suite
             ElseIf ModTrt = "Forets" Then
-                If Sais_TbRt(JRT).TypeObjet <> 6 Then GoTo Suite
+                If Sais_TbRt(JRT).TypeObjet <> TypeObjet.E_Foret Then GoTo Suite
             End If
 
             ' For types 5 and 1 the 4 corners are computed, not read from Sais. Arrays of 8 leave
             ' room for the closing copy at index 5.
-            If Sais_TbRt(JRT).TypeObjet = 5 Then
+            If Sais_TbRt(JRT).TypeObjet = TypeObjet.E_TextureSol Then
 
                 ReDim TbRt4(7)
                 ReDim TbRt3(7)
@@ -80,7 +80,7 @@ Module Api
 
                 WNbPtsPoly = 4
 
-            ElseIf Sais_TbRt(JRT).TypeObjet = 1 Then
+            ElseIf Sais_TbRt(JRT).TypeObjet = TypeObjet.E_Piste Then
 
                 ReDim TbRt4(7)
                 ReDim TbRt3(7)
@@ -108,7 +108,7 @@ Module Api
 
                 ' A type 4 outline with other than 4 points is logged and flagged but still
                 ' processed.
-                If Sais_TbRt(JRT).TypeObjet = 4 And WNbPtsPoly <> 4 Then
+                If Sais_TbRt(JRT).TypeObjet = TypeObjet.E_Planeur And WNbPtsPoly <> 4 Then
                     TStr = Api_Sp_Retrieve_Comments_Sur_Gl(Sais_TbRt(JRT).PtrDescr, _
                        Sais_TbRt(JRT).TypeObjet)
                     PrintLine(Gl_NbFicLog, SYST.Sys_Lang("Err0003") & " " & _
@@ -134,7 +134,7 @@ Module Api
 
             End If
 
-            If Sais_TbRt(JRT).TypeObjet = 4 Then
+            If Sais_TbRt(JRT).TypeObjet = TypeObjet.E_Planeur Then
                 'Nota 1  : Reoriente les points en sens anti-horaire 
                 ' => YTB(1) est toujours le point le + ouest 
                 ' => YTB(1) = point de départ 

@@ -564,13 +564,13 @@ suivnext:
     Function Api_Sp_Retrieve_Comments_Sur_Gl(ByRef PtrDescr As Integer, ByRef wTypeObjet As Byte) As String
 
         Select Case wTypeObjet
-            Case 6 : Api_Sp_Retrieve_Comments_Sur_Gl = Gl_TbForet(PtrDescr).Comments
-            Case 3 : Api_Sp_Retrieve_Comments_Sur_Gl = Gl_TbLigne(PtrDescr).Comments
-            Case 0 : Api_Sp_Retrieve_Comments_Sur_Gl = Sais_TbS_Objet(PtrDescr).Comments
-            Case 2 : Api_Sp_Retrieve_Comments_Sur_Gl = Gl_TbPark(PtrDescr).Comments
-            Case 1 : Api_Sp_Retrieve_Comments_Sur_Gl = Gl_TbPiste(PtrDescr).Comments
-            Case 4 : Api_Sp_Retrieve_Comments_Sur_Gl = Gl_TbPlaneur(PtrDescr).Comments
-            Case 5 : Api_Sp_Retrieve_Comments_Sur_Gl = Gl_TbTextureSol.Comments
+            Case TypeObjet.E_Foret : Api_Sp_Retrieve_Comments_Sur_Gl = Gl_TbForet(PtrDescr).Comments
+            Case TypeObjet.E_Ligne : Api_Sp_Retrieve_Comments_Sur_Gl = Gl_TbLigne(PtrDescr).Comments
+            Case TypeObjet.E_Objet : Api_Sp_Retrieve_Comments_Sur_Gl = Sais_TbS_Objet(PtrDescr).Comments
+            Case TypeObjet.E_Park : Api_Sp_Retrieve_Comments_Sur_Gl = Gl_TbPark(PtrDescr).Comments
+            Case TypeObjet.E_Piste : Api_Sp_Retrieve_Comments_Sur_Gl = Gl_TbPiste(PtrDescr).Comments
+            Case TypeObjet.E_Planeur : Api_Sp_Retrieve_Comments_Sur_Gl = Gl_TbPlaneur(PtrDescr).Comments
+            Case TypeObjet.E_TextureSol : Api_Sp_Retrieve_Comments_Sur_Gl = Gl_TbTextureSol.Comments
             Case Else : Api_Sp_Retrieve_Comments_Sur_Gl = ""
         End Select
 

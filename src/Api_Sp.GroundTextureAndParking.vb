@@ -47,17 +47,17 @@ lb_AddPoly:
 
             wTbFram(wTbFram_Jmax).Type_Surface = Apa_TbRt(JApa).TypeObjet
             'Texture appartient aux traces ?
-            If Apa_TbRt(JApa).TypeObjet = 5 Then
+            If Apa_TbRt(JApa).TypeObjet = TypeObjet.E_TextureSol Then
                 ' All type 5 polygons share the one ground texture built by
                 ' Api_Sp_Calc_Pts_TextureSol.
                 NomTexture = "TextureSol.dds"
             Else
                 'Rnsg le champ texture
-                If Apa_TbRt(JApa).TypeObjet = 2 Then
+                If Apa_TbRt(JApa).TypeObjet = TypeObjet.E_Park Then
                     Fic = New IO.FileInfo(Gl_TbPark(ptParkDescr).Texture)
 
                 End If
-                If Apa_TbRt(JApa).TypeObjet = 1 Then
+                If Apa_TbRt(JApa).TypeObjet = TypeObjet.E_Piste Then
                     Fic = New IO.FileInfo(Gl_TbPiste(ptParkDescr).Texture)
                 End If
 

@@ -434,7 +434,7 @@ suite01:
             My.Application.DoEvents()
             'chaque rt
             If Sais_TbRt(Rt).NbPts < 2 Then GoTo suitept01
-            If Sais_TbRt(Rt).TypeObjet <> 3 Then GoTo suitept01
+            If Sais_TbRt(Rt).TypeObjet <> TypeObjet.E_Ligne Then GoTo suitept01
             ptdeb = Sais_TbRt(Rt).PtrDeb
             ptfin = Sais_TbRt(Rt).PtrFin
             JCB = ptdeb

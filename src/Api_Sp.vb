@@ -25,7 +25,7 @@ Partial Module Api_Sp
             wTbFram(wTbFram_Jmax).DebApa = JJ
 
             PtrDescr = Apa_TbRt(JJ).PtrDescr
-            If Apa_TbRt(JJ).TypeObjet = 1 Then
+            If Apa_TbRt(JJ).TypeObjet = TypeObjet.E_Piste Then
                 wTbFram(wTbFram_Jmax).Type_Surface = Gl_TbPiste(PtrDescr).Type_Surface
             Else
                 wTbFram(wTbFram_Jmax).Type_Surface = Gl_TbPlaneur(PtrDescr).Type_Surface

@@ -114,7 +114,7 @@ Partial Public Class Frm
                         ' back only when exactly one track is selected.
                         If Sais_JNbTbSelLigMult = 1 Then
                             PSais.Psais_maj_Descr_selection(Sais_RtPtrEnCours)
-                            If Sais_TbRt(Sais_RtPtrEnCours).TypeObjet = 1 Then
+                            If Sais_TbRt(Sais_RtPtrEnCours).TypeObjet = TypeObjet.E_Piste Then
                                 PSais.PSais_Mod_4_pts_Piste(Sais_RtPtrEnCours, gl_S_Piste.XBmpRefCenter, gl_S_Piste.YBmpRefCenter)
                                 PSais.psais_aff_tout()
                                 Pic.Focus()
@@ -123,7 +123,7 @@ Partial Public Class Frm
                             ' from PtrDeb, so the list must still hold exactly these four.
                             ' Example: diagonal points (100,200) and (400,500) give (100,200),
                             ' (100,500), (400,500), (400,200).
-                            If Sais_TbRt(Sais_RtPtrEnCours).TypeObjet = 5 Then  'a rectangle
+                            If Sais_TbRt(Sais_RtPtrEnCours).TypeObjet = TypeObjet.E_TextureSol Then  'a rectangle
                                 PtrDeb = Sais_TbRt(Sais_RtPtrEnCours).PtrDeb
                                 Sais_TbRtPt(PtrDeb).X = Sais_Points_TextureSol(0).X
                                 Sais_TbRtPt(PtrDeb).Y = Sais_Points_TextureSol(0).Y
@@ -211,7 +211,7 @@ Partial Public Class Frm
 
                 ' The four vertices start at (0,0) and are linked first. PSais_Mod_4_pts_Piste
                 ' then sets them from the click position.
-                If Sais_TbRt(Sais_JMaxRt).TypeObjet = 1 Then 'a piste must be recreated
+                If Sais_TbRt(Sais_JMaxRt).TypeObjet = TypeObjet.E_Piste Then 'a piste must be recreated
                     'Create pt0
                     Sais_TbRtPt(Sais_JMaxRtPt).X = 0
                     Sais_TbRtPt(Sais_JMaxRtPt).Y = 0
@@ -285,7 +285,7 @@ Partial Public Class Frm
                 ' Corners are built from the two diagonal points of Sais_Points_TextureSol in the
                 ' order (x0,y0), (x0,y1), (x1,y1), (x1,y0). This is the same order the edit path
                 ' rewrites them in.
-                If Sais_TbRt(Sais_JMaxRt).TypeObjet = 5 Then  'a rectangle
+                If Sais_TbRt(Sais_JMaxRt).TypeObjet = TypeObjet.E_TextureSol Then  'a rectangle
                     Sais_TbRtPt(Sais_JMaxRtPt).X = Sais_Points_TextureSol(0).X
                     Sais_TbRtPt(Sais_JMaxRtPt).Y = Sais_Points_TextureSol(0).Y
                     Sais_TbRt(Sais_JMaxRt).NbPts = Sais_TbRt(Sais_JMaxRt).NbPts + 1
@@ -799,7 +799,7 @@ nRtSelPt:
 
                         If gl_ObjPtrEnCours = -1 Then Exit Sub
 
-                        gl_TypeObjet = 0
+                        gl_TypeObjet = TypeObjet.E_Objet
                         gl_S_Objet = Sais_TbS_Objet(gl_ObjPtrEnCours)
                         gl_Frm_Route_Cancel = 1
                         gl_Trt_Click_Init = 1

@@ -284,7 +284,7 @@ Partial Public Class Frm
                         IPt = Sais_TbSelLigMult(I).Ptr
                         ' For TypeObjet 1, the centre of the linked Gl_TbPiste entry moves by the
                         ' same amount, so it stays with its points.
-                        If Sais_TbRt(IPt).TypeObjet = 1 Then
+                        If Sais_TbRt(IPt).TypeObjet = TypeObjet.E_Piste Then
                             IndCrb = Sais_TbRt(IPt).PtrDescr
                             Gl_TbPiste(IndCrb).XBmpRefCenter = Gl_TbPiste(IndCrb).XBmpRefCenter + X1
                             Gl_TbPiste(IndCrb).YBmpRefCenter = Gl_TbPiste(IndCrb).YBmpRefCenter + Y1

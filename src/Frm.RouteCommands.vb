@@ -195,8 +195,8 @@ seulementlespoints:
         If Sais_RtPtrEnCours = -1 Then Exit Sub
         ' Point selection needs exactly one selected route, and routes of TypeObjet 5 or 1 are not
         ' accepted.
-        If Sais_TbRt(Sais_RtPtrEnCours).TypeObjet = 5 Then Exit Sub
-        If Sais_TbRt(Sais_RtPtrEnCours).TypeObjet = 1 Then Exit Sub
+        If Sais_TbRt(Sais_RtPtrEnCours).TypeObjet = TypeObjet.E_TextureSol Then Exit Sub
+        If Sais_TbRt(Sais_RtPtrEnCours).TypeObjet = TypeObjet.E_Piste Then Exit Sub
         PSais_FinSituation()
         Sais_FlSelRtPt = 1
         Sais_RtPt_Fl_EnCours = 0
@@ -210,8 +210,8 @@ seulementlespoints:
         If Gl_Inhibe_Api = 1 Then Exit Sub
         Sais_FlSelRt = 0
         If Sais_JNbTbSelLigMult <> 1 Then Exit Sub
-        If Sais_TbRt(Sais_RtPtrEnCours).TypeObjet = 5 Then Exit Sub
-        If Sais_TbRt(Sais_RtPtrEnCours).TypeObjet = 1 Then Exit Sub
+        If Sais_TbRt(Sais_RtPtrEnCours).TypeObjet = TypeObjet.E_TextureSol Then Exit Sub
+        If Sais_TbRt(Sais_RtPtrEnCours).TypeObjet = TypeObjet.E_Piste Then Exit Sub
         PSais_FinSituation()
         ' This test comes after PSais_FinSituation, so the current situation is ended even when a
         ' route with fewer than 2 points is refused.
@@ -226,8 +226,8 @@ seulementlespoints:
         If Gl_Inhibe_Api = 1 Then Exit Sub
         Sais_FlSelRt = 0
         If Sais_JNbTbSelLigMult <> 1 Then Exit Sub
-        If Sais_TbRt(Sais_RtPtrEnCours).TypeObjet = 5 Then Exit Sub
-        If Sais_TbRt(Sais_RtPtrEnCours).TypeObjet = 1 Then Exit Sub
+        If Sais_TbRt(Sais_RtPtrEnCours).TypeObjet = TypeObjet.E_TextureSol Then Exit Sub
+        If Sais_TbRt(Sais_RtPtrEnCours).TypeObjet = TypeObjet.E_Piste Then Exit Sub
         PSais_FinSituation()
         PSais_FinSituation()
         Sais_FlExtrRtPt = 1
@@ -260,8 +260,8 @@ seulementlespoints:
         If Sais_JNbTbSelLigMult <> 1 Then Exit Sub
 
         NoCrbSel = PSais_RechLaCrbeSelect()
-        If Sais_TbRt(NoCrbSel).TypeObjet = 5 Then Exit Sub
-        If Sais_TbRt(NoCrbSel).TypeObjet = 1 Then Exit Sub
+        If Sais_TbRt(NoCrbSel).TypeObjet = TypeObjet.E_TextureSol Then Exit Sub
+        If Sais_TbRt(NoCrbSel).TypeObjet = TypeObjet.E_Piste Then Exit Sub
         NoRt = NoCrbSel
         PtrDeb = Sais_TbRt(NoCrbSel).PtrDeb
         PtrFin = Sais_TbRt(NoCrbSel).PtrFin

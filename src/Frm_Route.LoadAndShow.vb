@@ -22,11 +22,11 @@ Partial Public Class Frm_Route
             ' option frame, with the last-used type checked.
             If Sais_FlNewRt <> EnServ Then
                 Select Case Gl_tmp_TypeObjet
-                    Case 1 : Frm_Route_Display_S_Piste()
-                    Case 2 : Frm_Route_Display_S_Park()
-                    Case 3 : Frm_Route_Display_S_Ligne()
-                    Case 4 : Frm_Route_Display_S_Planeur()
-                    Case 5 : Frm_Route_Display_S_Texturesol()
+                    Case TypeObjet.E_Piste : Frm_Route_Display_S_Piste()
+                    Case TypeObjet.E_Park : Frm_Route_Display_S_Park()
+                    Case TypeObjet.E_Ligne : Frm_Route_Display_S_Ligne()
+                    Case TypeObjet.E_Planeur : Frm_Route_Display_S_Planeur()
+                    Case TypeObjet.E_TextureSol : Frm_Route_Display_S_Texturesol()
                     ' Any type other than 1 to 5, including 0, falls back to forest. Load and
                     ' EnableDisable use the same fallback, so the three Select blocks must stay in
                     ' step.
@@ -86,15 +86,15 @@ Partial Public Class Frm_Route
             Else ' modif fl route
                 Gl_tmp_TypeObjet = Gl_TypeObjet
                 Select Case Gl_tmp_TypeObjet
-                    Case 1
+                    Case TypeObjet.E_Piste
                         Gl_tmp_S_Piste = Gl_S_Piste
-                    Case 2
+                    Case TypeObjet.E_Park
                         Gl_tmp_S_Park = Gl_S_Park
-                    Case 3
+                    Case TypeObjet.E_Ligne
                         Gl_tmp_S_Ligne = Gl_S_Ligne
-                    Case 4
+                    Case TypeObjet.E_Planeur
                         Gl_tmp_S_Planeur = Gl_S_Planeur
-                    Case 5
+                    Case TypeObjet.E_TextureSol
                         Gl_tmp_S_TextureSol = Gl_S_TextureSol
                     Case Else
                         Gl_tmp_S_Foret = Gl_S_Foret
@@ -106,10 +106,10 @@ Partial Public Class Frm_Route
         If Gl_FlTrtObjets = EnServ Then
             ' Objects do not use the route types, so the type is 0 in both branches.
             If Gl_FlNewObjet = EnServ Then
-                Gl_tmp_TypeObjet = 0
+                Gl_tmp_TypeObjet = TypeObjet.E_Objet
                 Gl_tmp_S_Objet = Gl_ini_Last_S_Objet
             Else
-                Gl_tmp_TypeObjet = 0
+                Gl_tmp_TypeObjet = TypeObjet.E_Objet
                 Gl_tmp_S_Objet = Gl_S_Objet
             End If
         End If
@@ -147,11 +147,11 @@ Partial Public Class Frm_Route
             If Sais_FlNewRt = EnServ Then
                 Gl_Trt_Click_Init = DsActif
                 Select Case Gl_tmp_TypeObjet
-                    Case 1 : Opt_Piste.Checked = EnServ
-                    Case 2 : Opt_Park.Checked = EnServ
-                    Case 3 : Opt_Ligne.Checked = EnServ
-                    Case 4 : Opt_Planeur.Checked = EnServ
-                    Case 5 : Opt_TextureSol.Checked = EnServ
+                    Case TypeObjet.E_Piste : Opt_Piste.Checked = EnServ
+                    Case TypeObjet.E_Park : Opt_Park.Checked = EnServ
+                    Case TypeObjet.E_Ligne : Opt_Ligne.Checked = EnServ
+                    Case TypeObjet.E_Planeur : Opt_Planeur.Checked = EnServ
+                    Case TypeObjet.E_TextureSol : Opt_TextureSol.Checked = EnServ
                     Case Else : Opt_Foret.Checked = EnServ
                 End Select
                 Fram_Opt_Surf_Tot.Visible = EnServ

@@ -128,7 +128,7 @@ Partial Public Class Frm_Route
 
         is_Last_Type = Gl_ini_Last_TypeObjet
 
-        Gl_TypeObjet = 0
+        Gl_TypeObjet = TypeObjet.E_Objet
         Gl_S_Objet = Gl_tmp_S_Objet
 
         Gl_ini_Last_TypeObjet = Gl_TypeObjet
@@ -305,7 +305,7 @@ Err:
         If Sais_FlNewRt <> 0 Then
             If Sais_JMaxRt <> 0 Then
                 For NumObjetEnCours = 1 To Sais_JMaxRt
-                    If Sais_TbRt(NumObjetEnCours).TypeObjet = 5 Then
+                    If Sais_TbRt(NumObjetEnCours).TypeObjet = TypeObjet.E_TextureSol Then
                         AffErreur(13)
                         Exit Sub
                     End If
@@ -315,7 +315,7 @@ Err:
 
         ' The working record and the last-used record both take the edited values before the write
         ' call.
-        Gl_TypeObjet = 5
+        Gl_TypeObjet = TypeObjet.E_TextureSol
         Gl_S_TextureSol = Gl_tmp_S_TextureSol
 
         Gl_ini_Last_TypeObjet = Gl_TypeObjet
@@ -441,7 +441,7 @@ Err:
 
         ' The choice is copied to the working record and to the last-used record before the write,
         ' so both hold the same values.
-        Gl_TypeObjet = 6
+        Gl_TypeObjet = TypeObjet.E_Foret
         Gl_S_Foret = Gl_tmp_S_Foret
 
         Gl_ini_Last_TypeObjet = Gl_TypeObjet
@@ -655,7 +655,7 @@ Err:
     Private Sub Cmd_S_Park_Ok_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cmd_S_Park_Ok.Click
 
         ' No check is made here. The temporary parking record is accepted as it stands.
-        Gl_TypeObjet = 2
+        Gl_TypeObjet = TypeObjet.E_Park
         Gl_S_Park = Gl_tmp_S_Park
 
         Gl_ini_Last_TypeObjet = Gl_TypeObjet

@@ -414,19 +414,19 @@ Partial Public Class Frm_Route
 		
 		' Type values 1-5 select their frame. Any other value shows the forest frame.
 		Select Case gl_tmp_TypeObjet
-			Case 1
+			Case TypeObjet.E_Piste
 				Place_Frame_Dans_Window((S_Piste))
 				S_Piste.Visible = True
-			Case 2
+			Case TypeObjet.E_Park
 				Place_Frame_Dans_Window((S_Park))
 				S_Park.Visible = True
-			Case 3
+			Case TypeObjet.E_Ligne
 				Place_Frame_Dans_Window((S_Ligne))
 				S_Ligne.Visible = True
-			Case 4
+			Case TypeObjet.E_Planeur
 				Place_Frame_Dans_Window((S_Planeur))
 				S_Planeur.Visible = True
-			Case 5
+			Case TypeObjet.E_TextureSol
 				Place_Frame_Dans_Window((S_TextureSol))
                 S_TextureSol.Visible = True
             Case Else
@@ -443,7 +443,7 @@ Partial Public Class Frm_Route
         If Gl_Trt_Click_Init = 1 Then
             Exit Sub
         End If
-		If Opt_Piste.Checked Then gl_tmp_TypeObjet = 1
+		If Opt_Piste.Checked Then gl_tmp_TypeObjet = TypeObjet.E_Piste
 	End Sub
 	
 	Private Sub Opt_Park_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Opt_Park.CheckedChanged
@@ -451,7 +451,7 @@ Partial Public Class Frm_Route
         If Gl_Trt_Click_Init = 1 Then
             Exit Sub
         End If
-		If Opt_Park.Checked Then gl_tmp_TypeObjet = 2
+		If Opt_Park.Checked Then gl_tmp_TypeObjet = TypeObjet.E_Park
 	End Sub
 	
 	Private Sub Opt_Ligne_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Opt_Ligne.CheckedChanged
@@ -459,7 +459,7 @@ Partial Public Class Frm_Route
         If Gl_Trt_Click_Init = 1 Then
             Exit Sub
         End If
-		If Opt_Ligne.Checked Then gl_tmp_TypeObjet = 3
+		If Opt_Ligne.Checked Then gl_tmp_TypeObjet = TypeObjet.E_Ligne
 	End Sub
 	
 	Private Sub Opt_Planeur_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Opt_Planeur.CheckedChanged
@@ -467,7 +467,7 @@ Partial Public Class Frm_Route
         If Gl_Trt_Click_Init = 1 Then
             Exit Sub
         End If
-		If Opt_Planeur.Checked Then gl_tmp_TypeObjet = 4
+		If Opt_Planeur.Checked Then gl_tmp_TypeObjet = TypeObjet.E_Planeur
 	End Sub
 	
 	Private Sub Opt_TextureSol_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Opt_TextureSol.CheckedChanged
@@ -475,7 +475,7 @@ Partial Public Class Frm_Route
         If Gl_Trt_Click_Init = 1 Then
             Exit Sub
         End If
-		If OPT_TextureSol.Checked Then gl_tmp_TypeObjet = 5
+		If OPT_TextureSol.Checked Then gl_tmp_TypeObjet = TypeObjet.E_TextureSol
 	End Sub
 	
 	Private Sub Opt_Foret_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Opt_Foret.CheckedChanged
@@ -483,7 +483,7 @@ Partial Public Class Frm_Route
         If Gl_Trt_Click_Init = 1 Then
             Exit Sub
         End If
-		If opt_Foret.Checked Then gl_tmp_TypeObjet = 6
+		If opt_Foret.Checked Then gl_tmp_TypeObjet = TypeObjet.E_Foret
 	End Sub
 	
 	Private Sub Cmd_Opt_Surf_Cancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Cmd_Opt_Surf_Cancel.Click
@@ -505,15 +505,15 @@ Partial Public Class Frm_Route
         ' These cases must stay in step with Frm_Route_Place_sur_Form. Any type other than 1-5 is
         ' treated as forest.
         Select Case gl_tmp_TypeObjet
-            Case 1
+            Case TypeObjet.E_Piste
                 Frm_Route_Display_S_Piste()
-            Case 2
+            Case TypeObjet.E_Park
                 Frm_Route_Display_S_Park()
-            Case 3
+            Case TypeObjet.E_Ligne
                 Frm_Route_Display_S_Ligne()
-            Case 4
+            Case TypeObjet.E_Planeur
                 Frm_Route_Display_S_Planeur()
-            Case 5
+            Case TypeObjet.E_TextureSol
                 Frm_Route_Display_S_Texturesol()
             Case Else
                 Frm_Route_Display_S_Foret()
@@ -525,7 +525,7 @@ Partial Public Class Frm_Route
 		
 		' The edited values become both the current settings and the last-used settings, and are
 		' saved. gl_Frm_Route_Cancel 0 marks the dialog as accepted.
-		gl_TypeObjet = 4
+		gl_TypeObjet = TypeObjet.E_Planeur
         gl_S_Planeur = gl_tmp_S_Planeur
 
         gl_ini_Last_TypeObjet = gl_TypeObjet

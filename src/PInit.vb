@@ -637,7 +637,7 @@ Public Sub PInit_Save(ByRef FlSaveSous As Short, ByRef DirNomSave As String)
             Cd = Sais_TbRt(Cc).PtrDescr
 
             Select Case Sais_TbRt(Cc).TypeObjet
-                Case Is = 1
+                Case TypeObjet.E_Piste
                     E = "      " & Str$(Gl_TbPiste(Cd).Longueur) & " " & Str$(Gl_TbPiste(Cd).Largeur) & " " & Str$(Gl_TbPiste(Cd).Dir) & " " & Str$(Gl_TbPiste(Cd).Type_Surface)
                     PrintLine(CFich, E)
                     E = "      " & Str$(Gl_TbPiste(Cd).XminExtern) & " " & Str$(Gl_TbPiste(Cd).YminExtern) & " " & Str$(Gl_TbPiste(Cd).XmaxExtern) & " " & Str$(Gl_TbPiste(Cd).YMaxExtern)
@@ -655,7 +655,7 @@ Public Sub PInit_Save(ByRef FlSaveSous As Short, ByRef DirNomSave As String)
                     E = "      " & Chr(34) & Gl_TbPiste(Cd).Comments & Chr(34)
                     PrintLine(CFich, E)
 
-                Case Is = 2
+                Case TypeObjet.E_Park
                     E = "      " & Str$(Gl_TbPark(Cd).Resolution) & " " & Str$(Gl_TbPark(Cd).Rotation)
                     PrintLine(CFich, E)
                     E = "      " & Chr(34) & Gl_TbPark(Cd).Texture & Chr(34)
@@ -663,7 +663,7 @@ Public Sub PInit_Save(ByRef FlSaveSous As Short, ByRef DirNomSave As String)
                     E = "      " & Chr(34) & Gl_TbPark(Cd).Comments & Chr(34)
                     PrintLine(CFich, E)
 
-                Case Is = 3
+                Case TypeObjet.E_Ligne
                     ' CByte(True) is 255 and CByte(False) is 0; the loader treats any non-zero
                     ' value as True.
                     E = "      " & Str$(Gl_TbLigne(Cd).Opt_Type) & " " & Str$(CByte(Gl_TbLigne(Cd).Chk_Ferme))
@@ -671,13 +671,13 @@ Public Sub PInit_Save(ByRef FlSaveSous As Short, ByRef DirNomSave As String)
                     E = "      " & Chr(34) & Gl_TbLigne(Cd).Comments & Chr(34)
                     PrintLine(CFich, E)
 
-                Case Is = 4
+                Case TypeObjet.E_Planeur
                     E = "      " & Str$(Gl_TbPlaneur(Cd).Type_Surface)
                     PrintLine(CFich, E)
                     E = "      " & Chr(34) & Gl_TbPlaneur(Cd).Comments & Chr(34)
                     PrintLine(CFich, E)
 
-                Case Is = 5
+                Case TypeObjet.E_TextureSol
                     E = "      " & Str$(Gl_TbTextureSol.Transp) & " " & Str$(Gl_TbTextureSol.DimTexture) & " " & Str$(Gl_TbTextureSol.Coeff)
                     PrintLine(CFich, E)
                     E = "      " & Chr(34) & Gl_TbTextureSol.Comments & Chr(34)
@@ -956,7 +956,7 @@ Public Sub PInit_Load(ByRef WFileLoad)
             ' init descriptif Piste/Ligne etc..
             Select Case Sais_TbRt(Cc).TypeObjet
 
-                Case Is = 1
+                Case TypeObjet.E_Piste
 
                     ' The Gl_S_Piste fields are filled before PSais_Add_NewDescrLig is called. Its
                     ' CPtrDescr result becomes the route's PtrDescr, which PInit_Save uses to
@@ -1001,7 +1001,7 @@ Public Sub PInit_Load(ByRef WFileLoad)
                     PSais_Add_NewDescrLig(Sais_TbRt(Cc).TypeObjet, CPtrDescr)
                     Sais_TbRt(Cc).PtrDescr = CPtrDescr
 
-                Case Is = 2
+                Case TypeObjet.E_Park
                     PInit_LecTxt5(CNumFile)
                     Pinit_Z() : Gl_S_Park.Resolution = Val(Gl_R)
                     Pinit_Z() : Gl_S_Park.Rotation = Val(Gl_R)
@@ -1014,7 +1014,7 @@ Public Sub PInit_Load(ByRef WFileLoad)
                     PSais_Add_NewDescrLig(Sais_TbRt(Cc).TypeObjet, CPtrDescr)
                     Sais_TbRt(Cc).PtrDescr = CPtrDescr
 
-                Case Is = 3
+                Case TypeObjet.E_Ligne
                     PInit_LecTxt5(CNumFile)
                     Pinit_Z() : Gl_S_Ligne.Opt_Type = CByte(Val(Gl_R))
                     Pinit_Z() : Gl_S_Ligne.Chk_Ferme = Val(Gl_R) <> 0
@@ -1024,7 +1024,7 @@ Public Sub PInit_Load(ByRef WFileLoad)
                     PSais_Add_NewDescrLig(Sais_TbRt(Cc).TypeObjet, CPtrDescr)
                     Sais_TbRt(Cc).PtrDescr = CPtrDescr
 
-                Case Is = 4
+                Case TypeObjet.E_Planeur
                     PInit_LecTxt5(CNumFile)
                     Pinit_Z() : Gl_S_Planeur.Type_Surface = CInt(Val(Gl_R))
                     PInit_LecTxt5(CNumFile)
@@ -1033,7 +1033,7 @@ Public Sub PInit_Load(ByRef WFileLoad)
                     PSais_Add_NewDescrLig(Sais_TbRt(Cc).TypeObjet, CPtrDescr)
                     Sais_TbRt(Cc).PtrDescr = CPtrDescr
 
-                Case Is = 5
+                Case TypeObjet.E_TextureSol
                     PInit_LecTxt5(CNumFile)
                     Pinit_Z() : Gl_S_TextureSol.Transp = CShort(Val(Gl_R))
                     Pinit_Z() : Gl_S_TextureSol.DimTexture = CShort(Val(Gl_R))
@@ -1623,7 +1623,7 @@ Public Sub PInit_Last_Updated_Write_Rt()
 
     Select Case Gl_ini_Last_TypeObjet
 
-        Case 0      ' Objet
+        Case TypeObjet.E_Objet      ' Objet
 
             CErWrite = WritePrivateProfileString("AptCndrX", "Last_S_Objet_DirFicObjet", Gl_ini_Last_S_Objet.DirFicObjet, Base_ini)
             CErWrite = WritePrivateProfileString("AptCndrX", "Last_S_Objet_CoeffDim", Str$(Gl_ini_Last_S_Objet.CoeffDim), Base_ini)
@@ -1632,7 +1632,7 @@ Public Sub PInit_Last_Updated_Write_Rt()
             CErWrite = WritePrivateProfileString("AptCndrX", "Last_S_Objet_Chk_AffDetail", Str$(CByte(Gl_ini_Last_S_Objet.Chk_AffDetail)), Base_ini)
             CErWrite = WritePrivateProfileString("AptCndrX", "Last_S_Objet_Comments", Gl_ini_Last_S_Objet.Comments, Base_ini)
 
-        Case 1      ' Piste
+        Case TypeObjet.E_Piste      ' Piste
 
             CErWrite = WritePrivateProfileString("AptCndrX", "Last_S_Piste_Type_Surface", Str$(Gl_ini_Last_S_Piste.Type_Surface), Base_ini)
             CErWrite = WritePrivateProfileString("AptCndrX", "Last_S_Piste_Longueur", Str$(Gl_ini_Last_S_Piste.Longueur), Base_ini)
@@ -1656,25 +1656,25 @@ Public Sub PInit_Last_Updated_Write_Rt()
             CErWrite = WritePrivateProfileString("AptCndrX", "Last_S_Piste_LargeurRef", Str$(Gl_ini_Last_S_Piste.LargeurRef), Base_ini)
             CErWrite = WritePrivateProfileString("AptCndrX", "Last_S_Piste_FlTransp", Str$(Gl_ini_Last_S_Piste.FlTransp), Base_ini)
 
-        Case 2      ' Park
+        Case TypeObjet.E_Park      ' Park
 
             CErWrite = WritePrivateProfileString("AptCndrX", "Last_S_Park_Resolution", Str$(Gl_ini_Last_S_Park.Resolution), Base_ini)
             CErWrite = WritePrivateProfileString("AptCndrX", "Last_S_Park_Rotation", Str$(Gl_ini_Last_S_Park.Rotation), Base_ini)
             CErWrite = WritePrivateProfileString("AptCndrX", "Last_S_Park_Texture", Gl_ini_Last_S_Park.Texture, Base_ini)
             CErWrite = WritePrivateProfileString("AptCndrX", "Last_S_Park_Comments", Gl_ini_Last_S_Park.Comments, Base_ini)
 
-        Case 3      ' Ligne
+        Case TypeObjet.E_Ligne      ' Ligne
 
             CErWrite = WritePrivateProfileString("AptCndrX", "Last_S_Ligne_Opt_Type", Str$(Gl_ini_Last_S_Ligne.Opt_Type), Base_ini)
             CErWrite = WritePrivateProfileString("AptCndrX", "Last_S_Ligne_Ferme", Str$(CByte(Gl_ini_Last_S_Ligne.Chk_Ferme)), Base_ini)
             CErWrite = WritePrivateProfileString("AptCndrX", "Last_S_Ligne_Comments", Gl_ini_Last_S_Ligne.Comments, Base_ini)
 
-        Case 4      ' Planeur
+        Case TypeObjet.E_Planeur      ' Planeur
 
             CErWrite = WritePrivateProfileString("AptCndrX", "Last_S_Planeur_Type_Surface", Str$(Gl_ini_Last_S_Planeur.Type_Surface), Base_ini)
             CErWrite = WritePrivateProfileString("AptCndrX", "Last_S_Planeur_Comments", Gl_ini_Last_S_Planeur.Comments, Base_ini)
 
-        Case 5      ' Texture sol
+        Case TypeObjet.E_TextureSol      ' Texture sol
 
             CErWrite = WritePrivateProfileString("AptCndrX", "Last_S_TextureSol_Transp", Str$(Gl_ini_Last_S_TextureSol.Transp), Base_ini)
             CErWrite = WritePrivateProfileString("AptCndrX", "Last_S_TextureSol_Coeff", Str$(Gl_ini_Last_S_TextureSol.Coeff), Base_ini)

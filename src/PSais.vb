@@ -671,7 +671,7 @@ Module PSais
 
         ' Curves of TypeObjet 1 also get a 10-pixel cross at the centre stored in their Gl_TbPiste
         ' entry.
-        If Sais_TbRt(Ptr).TypeObjet = 1 Then       'si c'est une piste : crbe + milieu
+        If Sais_TbRt(Ptr).TypeObjet = TypeObjet.E_Piste Then       'si c'est une piste : crbe + milieu
 
             Dim MilPisteX1 As Double
             Dim MilPisteX2 As Double
@@ -843,7 +843,7 @@ Module PSais
             Ptr2 = Sais_TbRtPt(Ptr1).PtrSuiv
         Loop
 
-        If Sais_TbRt(Ptr).TypeObjet = 1 Then       'si c'est une piste : crbe + milieu
+        If Sais_TbRt(Ptr).TypeObjet = TypeObjet.E_Piste Then       'si c'est une piste : crbe + milieu
 
             Dim MilPisteX1 As Double
             Dim MilPisteX2 As Double
@@ -869,13 +869,13 @@ Module PSais
 
         PSais_PenColour_Crbe = PenObjet
 
-        If Sais_TbRt(Ptr).TypeObjet = 0 Then Exit Function
-        If Sais_TbRt(Ptr).TypeObjet = 1 Then PSais_PenColour_Crbe = PenPiste
-        If Sais_TbRt(Ptr).TypeObjet = 2 Then PSais_PenColour_Crbe = PenPark
-        If Sais_TbRt(Ptr).TypeObjet = 3 Then PSais_PenColour_Crbe = PenLigne
-        If Sais_TbRt(Ptr).TypeObjet = 4 Then PSais_PenColour_Crbe = PenPlaneur
-        If Sais_TbRt(Ptr).TypeObjet = 6 Then PSais_PenColour_Crbe = PenForet
-        If Sais_TbRt(Ptr).TypeObjet = 5 Then PSais_PenColour_Crbe = PenTextureSol
+        If Sais_TbRt(Ptr).TypeObjet = TypeObjet.E_Objet Then Exit Function
+        If Sais_TbRt(Ptr).TypeObjet = TypeObjet.E_Piste Then PSais_PenColour_Crbe = PenPiste
+        If Sais_TbRt(Ptr).TypeObjet = TypeObjet.E_Park Then PSais_PenColour_Crbe = PenPark
+        If Sais_TbRt(Ptr).TypeObjet = TypeObjet.E_Ligne Then PSais_PenColour_Crbe = PenLigne
+        If Sais_TbRt(Ptr).TypeObjet = TypeObjet.E_Planeur Then PSais_PenColour_Crbe = PenPlaneur
+        If Sais_TbRt(Ptr).TypeObjet = TypeObjet.E_Foret Then PSais_PenColour_Crbe = PenForet
+        If Sais_TbRt(Ptr).TypeObjet = TypeObjet.E_TextureSol Then PSais_PenColour_Crbe = PenTextureSol
 
     End Function
 
@@ -1400,7 +1400,7 @@ Module PSais
         SubDistMinGlobal = 9999999999999.0#
 
         For RtPtrEncours = 1 To Sais_JMaxRt
-            If Sais_TbRt(RtPtrEncours).TypeObjet = 0 Then GoTo suiv
+            If Sais_TbRt(RtPtrEncours).TypeObjet = TypeObjet.E_Objet Then GoTo suiv
             If Sais_TbRt(RtPtrEncours).NbPts = 0 Then GoTo suiv
 
             jPtRt = Sais_TbRt(RtPtrEncours).PtrDeb
@@ -2396,27 +2396,27 @@ Fin:
     Public Sub PSais_Add_NewDescrLig(ByRef WTypeObjet As Byte, ByRef PtrDescr As Integer)
         Select Case WTypeObjet
 
-            Case 1
+            Case TypeObjet.E_Piste
                 Call Sais_RedimTbPiste()
                 Gl_Jmax_TbPiste = Gl_Jmax_TbPiste + 1
                 Gl_TbPiste(Gl_Jmax_TbPiste) = Gl_S_Piste
                 PtrDescr = Gl_Jmax_TbPiste
-            Case 2
+            Case TypeObjet.E_Park
                 Call Sais_RedimTbPark()
                 Gl_Jmax_TbPark = Gl_Jmax_TbPark + 1
                 Gl_TbPark(Gl_Jmax_TbPark) = Gl_S_Park
                 PtrDescr = Gl_Jmax_TbPark
-            Case 3
+            Case TypeObjet.E_Ligne
                 Call Sais_RedimTbLigne()
                 Gl_Jmax_TbLigne = Gl_Jmax_TbLigne + 1
                 Gl_TbLigne(Gl_Jmax_TbLigne) = Gl_S_Ligne
                 PtrDescr = Gl_Jmax_TbLigne
-            Case 4
+            Case TypeObjet.E_Planeur
                 Call Sais_RedimPlaneur()
                 Gl_Jmax_TbPlaneur = Gl_Jmax_TbPlaneur + 1
                 Gl_TbPlaneur(Gl_Jmax_TbPlaneur) = Gl_S_Planeur
                 PtrDescr = Gl_Jmax_TbPlaneur
-            Case 5
+            Case TypeObjet.E_TextureSol
                 PtrDescr = 0
                 Gl_TbTextureSol = Gl_S_TextureSol
             Case Else
@@ -2739,7 +2739,7 @@ Fin:
 
 
         Gl_S_Piste = Gl_Piste_Apt
-        Gl_TypeObjet = 1
+        Gl_TypeObjet = TypeObjet.E_Piste
 
         ' Aug 1 keeps room for the increment below with one slot to spare.
         Call Sais_RedimRt(1)        ' prealloc
