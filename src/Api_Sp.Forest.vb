@@ -196,8 +196,8 @@ Partial Module Api_Sp
             ' 0 is dense, 1 medium, any other value sparse. With DistF_min 5 and dense defaults,
             ' Dist is 2.5 and DeltaDist 4.5, giving a 3.5 step and up to 2.0 of jitter.
             Select Case Gl_TbForet(PtrDescr).Opt_Densite
-                Case 0 : Dist = DistF_min * DensiteDense_min : DeltaDist = DistF_min * DensiteDense_max
-                Case 1 : Dist = DistF_min * DensiteMoyen_min : DeltaDist = DistF_min * DensiteMoyen_max
+                Case Pop_Densite.E_Dense : Dist = DistF_min * DensiteDense_min : DeltaDist = DistF_min * DensiteDense_max
+                Case Pop_Densite.E_Moy : Dist = DistF_min * DensiteMoyen_min : DeltaDist = DistF_min * DensiteMoyen_max
                 Case Else : Dist = DistF_min * DensiteFaible_min : DeltaDist = DistF_min * DensiteFaible_max
             End Select
             PtrTreeDX = Apa_TbRt(j).PtrDeb

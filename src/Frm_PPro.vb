@@ -1328,9 +1328,9 @@ TraiteReponse:
                 Gl_Piste_Apt.Texture = Sys_AddSlashDir(Base_Resource) & "Textures_Jpg\Pistes1.jpg"
                 ' Only FlAsphalt = 1 gives surface type 1; any other value gives 2.
                 If G_TbApt(j).FlAsphalt = 1 Then
-                    Gl_Piste_Apt.Type_Surface = 1
+                    Gl_Piste_Apt.Type_Surface = E_Type_Surface.Asphalte
                 Else
-                    Gl_Piste_Apt.Type_Surface = 2
+                    Gl_Piste_Apt.Type_Surface = E_Type_Surface.Gazon
                 End If
 
                 Dim tabinfo(14) As String

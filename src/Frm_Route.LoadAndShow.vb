@@ -308,9 +308,9 @@ Partial Public Class Frm_Route
         'Sol type cocher
         Select Case Gl_tmp_S_Piste.Type_Surface
             ' A Type_Surface outside 0 to 2 leaves the radio buttons as they were.
-            Case 0 : S_Piste_Opt_Prairie.Checked = EnServ
-            Case 1 : S_Piste_Opt_Asphalte.Checked = EnServ
-            Case 2 : S_Piste_Opt_Gazon.Checked = EnServ
+            Case E_Type_Surface.Prairie : S_Piste_Opt_Prairie.Checked = EnServ
+            Case E_Type_Surface.Asphalte : S_Piste_Opt_Asphalte.Checked = EnServ
+            Case E_Type_Surface.Gazon : S_Piste_Opt_Gazon.Checked = EnServ
         End Select
 
         'Affectation DurctTextureRoute

@@ -185,11 +185,11 @@ Partial Public Class Frm_Route
 
         ' Values outside 0-2 leave the buttons as they were.
         Select Case gl_tmp_S_Planeur.Type_Surface
-            Case 0
+            Case E_Type_Surface.Prairie
                 S_Planeur_Opt_Prairie.Checked = True
-            Case 1
+            Case E_Type_Surface.Asphalte
                 S_Planeur_Opt_Asphalte.Checked = True
-            Case 2
+            Case E_Type_Surface.Gazon
                 S_Planeur_Opt_Gazon.Checked = True
         End Select
         S_Planeur_Comments.Text = gl_tmp_S_Planeur.Comments
@@ -394,9 +394,9 @@ Partial Public Class Frm_Route
 		
 		' 0 is dense and 1 is medium. Any other value is low.
 		Select Case gl_tmp_S_Foret.Opt_Densite
-            Case 0
+            Case Pop_Densite.E_Dense
                 S_Foret_Opt_Pop_Dense.Checked = True
-            Case 1
+            Case Pop_Densite.E_Moy
                 S_Foret_Opt_Pop_Moy.Checked = True
             Case Else
                 S_Foret_Opt_Pop_Faible.Checked = True

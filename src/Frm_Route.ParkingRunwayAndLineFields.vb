@@ -684,13 +684,13 @@ gt1:
         ' While Gl_Trt_Click_Init is 1 the change is ignored and Type_Surface keeps its value.
         If Gl_Trt_Click_Init = 1 Then Exit Sub
         If S_Planeur_Opt_Prairie.Checked = True Then
-            Gl_tmp_S_Planeur.Type_Surface = 0
+            Gl_tmp_S_Planeur.Type_Surface = E_Type_Surface.Prairie
         End If
     End Sub
     Private Sub S_Planeur_Opt_Asphalte_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles S_Planeur_Opt_Asphalte.CheckedChanged
         If Gl_Trt_Click_Init = 1 Then Exit Sub
         If S_Planeur_Opt_Asphalte.Checked = True Then
-            Gl_tmp_S_Planeur.Type_Surface = 1
+            Gl_tmp_S_Planeur.Type_Surface = E_Type_Surface.Asphalte
         End If
     End Sub
 

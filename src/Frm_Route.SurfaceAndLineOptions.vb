@@ -8,7 +8,7 @@ Partial Public Class Frm_Route
         ' CheckedChanged also fires on the button being cleared, so only the newly checked button
         ' writes its code.
         If Me.S_Planeur_Opt_Gazon.Checked = True Then
-            Gl_tmp_S_Planeur.Type_Surface = 2
+            Gl_tmp_S_Planeur.Type_Surface = E_Type_Surface.Gazon
         End If
     End Sub
 
@@ -17,7 +17,7 @@ Partial Public Class Frm_Route
         If Me.S_Piste_Opt_Prairie.Checked = True Then
             ' Surface codes are 0 meadow, 1 asphalt and 2 grass, the same codes the glider strip
             ' handler uses.
-            Gl_tmp_S_Piste.Type_Surface = 0
+            Gl_tmp_S_Piste.Type_Surface = E_Type_Surface.Prairie
         End If
     End Sub
 
@@ -25,7 +25,7 @@ Partial Public Class Frm_Route
     Private Sub S_Piste_Opt_Asphalte_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles S_Piste_Opt_Asphalte.CheckedChanged
         If Gl_Trt_Click_Init = 1 Then Exit Sub
         If Me.S_Piste_Opt_Asphalte.Checked = True Then
-            Gl_tmp_S_Piste.Type_Surface = 1
+            Gl_tmp_S_Piste.Type_Surface = E_Type_Surface.Asphalte
         End If
     End Sub
 
@@ -33,7 +33,7 @@ Partial Public Class Frm_Route
     Private Sub S_Piste_Opt_Gazon_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles S_Piste_Opt_Gazon.CheckedChanged
         If Gl_Trt_Click_Init = 1 Then Exit Sub
         If Me.S_Piste_Opt_Gazon.Checked = True Then
-            Gl_tmp_S_Piste.Type_Surface = 2
+            Gl_tmp_S_Piste.Type_Surface = E_Type_Surface.Gazon
         End If
     End Sub
 
