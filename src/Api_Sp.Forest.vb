@@ -100,7 +100,7 @@ Partial Module Api_Sp
             NomArbre = IniReadValue("Feuillus", j, "", Base_Param)
             If NomArbre <> "" Then
                 ChainValX = Sys_AddSlashDir(Base_Path) & "Resource\Arbres\" & NomArbre
-                If System.IO.File.Exists(CStr(ChainValX)) Then
+                If System.IO.File.Exists(ChainValX) Then
                     Call XConvDX(ChainValX, False, "", PtrRetDXConv)
                     ' Only a successful conversion adds the model; a failure is logged and flags
                     ' the error but loading goes on.
@@ -128,7 +128,7 @@ Partial Module Api_Sp
             NomArbre = IniReadValue("Coniferes", j, "", Base_Param)
             If NomArbre <> "" Then
                 ChainValX = Sys_AddSlashDir(Base_Path) & "Resource\Arbres\" & NomArbre
-                If System.IO.File.Exists(CStr(ChainValX)) Then
+                If System.IO.File.Exists(ChainValX) Then
                     Call XConvDX(ChainValX, False, "", PtrRetDXConv)
                     If PtrRetDXConv = 0 Then
 

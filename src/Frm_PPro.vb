@@ -503,7 +503,7 @@ TestFic:
             Case Keys.Enter
                 Call XCenterTrack_Validating(Nothing, New System.ComponentModel.CancelEventArgs())
             Case Keys.Escape
-                XCenterTrack.Text = PTrim_CStr(CDbl(Gl_Tmp_Pro_XCenterTrack))
+                XCenterTrack.Text = PTrim_CStr(Gl_Tmp_Pro_XCenterTrack)
         End Select
     End Sub
 
@@ -544,7 +544,7 @@ TestFic:
             Case Keys.Enter
                 Call YCenterTrack_Validating(Nothing, New System.ComponentModel.CancelEventArgs())
             Case Keys.Escape
-                YCenterTrack.Text = PTrim_CStr(CDbl(Gl_Tmp_Pro_YCenterTrack))
+                YCenterTrack.Text = PTrim_CStr(Gl_Tmp_Pro_YCenterTrack)
         End Select
     End Sub
 
@@ -582,7 +582,7 @@ TestFic:
             Case Keys.Enter
                 Call LonDecCenterTrack_Validating(Nothing, New System.ComponentModel.CancelEventArgs())
             Case Keys.Escape
-                LonDecCenterTrack.Text = PTrim_CStr(CDbl(Gl_Tmp_Pro_LonDecCenterTrack))
+                LonDecCenterTrack.Text = PTrim_CStr(Gl_Tmp_Pro_LonDecCenterTrack)
         End Select
     End Sub
 
@@ -629,7 +629,7 @@ TestFic:
             Case Keys.Enter
                 Call LatDecCenterTrack_Validating(Nothing, New System.ComponentModel.CancelEventArgs())
             Case Keys.Escape
-                LatDecCenterTrack.Text = PTrim_CStr(CDbl(Gl_Tmp_Pro_LatDecCenterTrack))
+                LatDecCenterTrack.Text = PTrim_CStr(Gl_Tmp_Pro_LatDecCenterTrack)
         End Select
     End Sub
 
@@ -673,7 +673,7 @@ TestFic:
             Case Keys.Enter
                 Call LonDecPtOuest_Validating(Nothing, New System.ComponentModel.CancelEventArgs())
             Case Keys.Escape
-                LonDecPtOuest.Text = PTrim_CStr(CDbl(Gl_Tmp_Pro_LonDecPtOuest))
+                LonDecPtOuest.Text = PTrim_CStr(Gl_Tmp_Pro_LonDecPtOuest)
         End Select
     End Sub
 
@@ -717,7 +717,7 @@ TestFic:
             Case Keys.Enter
                 Call LatDecPtOuest_Validating(Nothing, New System.ComponentModel.CancelEventArgs())
             Case Keys.Escape
-                LatDecPtOuest.Text = PTrim_CStr(CDbl(Gl_Tmp_Pro_LatDecPtOuest))
+                LatDecPtOuest.Text = PTrim_CStr(Gl_Tmp_Pro_LatDecPtOuest)
         End Select
     End Sub
 
@@ -761,7 +761,7 @@ TestFic:
             Case Keys.Enter
                 Call LonDecPtEst_Validating(Nothing, New System.ComponentModel.CancelEventArgs())
             Case Keys.Escape
-                LonDecPtEst.Text = PTrim_CStr(CDbl(Gl_Tmp_Pro_LonDecPtEst))
+                LonDecPtEst.Text = PTrim_CStr(Gl_Tmp_Pro_LonDecPtEst)
         End Select
     End Sub
 
@@ -805,7 +805,7 @@ TestFic:
             Case Keys.Enter
                 Call LatDecPtEst_Validating(Nothing, New System.ComponentModel.CancelEventArgs())
             Case Keys.Escape
-                LatDecPtEst.Text = PTrim_CStr(CDbl(Gl_Tmp_Pro_LatDecPtEst))
+                LatDecPtEst.Text = PTrim_CStr(Gl_Tmp_Pro_LatDecPtEst)
         End Select
     End Sub
 
@@ -866,7 +866,7 @@ TestFic:
             Case Keys.Enter
                 Call XptOuest_Validating(Nothing, New System.ComponentModel.CancelEventArgs())
             Case Keys.Escape
-                XptOuest.Text = PTrim_CStr(CDbl(Gl_Tmp_Pro_XptOuest))
+                XptOuest.Text = PTrim_CStr(Gl_Tmp_Pro_XptOuest)
         End Select
     End Sub
 
@@ -905,7 +905,7 @@ TestFic:
             Case Keys.Enter
                 Call YptOuest_Validating(Nothing, New System.ComponentModel.CancelEventArgs())
             Case Keys.Escape
-                YptOuest.Text = PTrim_CStr(CDbl(Gl_Tmp_Pro_YptOuest))
+                YptOuest.Text = PTrim_CStr(Gl_Tmp_Pro_YptOuest)
         End Select
     End Sub
 
@@ -942,7 +942,7 @@ TestFic:
             Case Keys.Enter
                 Call XptEst_Validating(Nothing, New System.ComponentModel.CancelEventArgs())
             Case Keys.Escape
-                XptEst.Text = PTrim_CStr(CDbl(Gl_Tmp_Pro_XptEst))
+                XptEst.Text = PTrim_CStr(Gl_Tmp_Pro_XptEst)
         End Select
     End Sub
 
@@ -979,7 +979,7 @@ TestFic:
             Case Keys.Enter
                 Call YptEst_Validating(Nothing, New System.ComponentModel.CancelEventArgs())
             Case Keys.Escape
-                YptEst.Text = PTrim_CStr(CDbl(Gl_Tmp_Pro_YptEst))
+                YptEst.Text = PTrim_CStr(Gl_Tmp_Pro_YptEst)
         End Select
     End Sub
 
@@ -1016,7 +1016,7 @@ TestFic:
             Case Keys.Enter
                 Call LonMparPixel_Validating(Nothing, New System.ComponentModel.CancelEventArgs())
             Case Keys.Escape
-                LonMparPixel.Text = PTrim_CStr(CDbl(Gl_Tmp_Pro_LonMparPixel))
+                LonMparPixel.Text = PTrim_CStr(Gl_Tmp_Pro_LonMparPixel)
         End Select
     End Sub
 
@@ -1055,7 +1055,7 @@ TestFic:
             Case Keys.Enter
                 Call LatMparPixel_Validating(Nothing, New System.ComponentModel.CancelEventArgs())
             Case Keys.Escape
-                LatMparPixel.Text = PTrim_CStr(CDbl(Gl_Tmp_Pro_LatMparPixel))
+                LatMparPixel.Text = PTrim_CStr(Gl_Tmp_Pro_LatMparPixel)
         End Select
     End Sub
 

@@ -67,7 +67,7 @@ Partial Public Class Frm_Route
 				tbPoint(4).X = CSng(x1)
 				tbPoint(4).Y = CSng(y2)
 				
-				If CStr(Format(iz, "00")) = wSNumTex Then
+				If Format(iz, "00") = wSNumTex Then
 					'Piste retenue => trace en rouge
 					blSNumTrouve = True
 					'Renvoi des coordonnées de la piste sélectionnée
@@ -93,17 +93,17 @@ Partial Public Class Frm_Route
 		S_Park_Resolution.Text = PTrim_CStr(gl_tmp_S_Park.Resolution)
 		S_Park_Rotation.Text = PTrim_CStr(gl_tmp_S_Park.Rotation)
 
-        S_Park_L_Texture.Text = CStr(gl_tmp_S_Park.Texture)
+        S_Park_L_Texture.Text = gl_tmp_S_Park.Texture
 		S_Park_L_Sizes.Text = ""
 		
 		' An empty texture is replaced by the default concrete texture. The label set at 85 keeps
 		' the empty value unless the file exists.
-		If CStr(gl_tmp_S_Park.Texture) = "" Then
+		If gl_tmp_S_Park.Texture = "" Then
             gl_tmp_S_Park.Texture = Sys_AddSlashDir(Base_Resource) & "Textures_Jpg\R_Beton1.jpg"
 		End If
-		If CStr(gl_tmp_S_Park.Texture) <> "" Then
+		If gl_tmp_S_Park.Texture <> "" Then
             If System.IO.File.Exists(gl_tmp_S_Park.Texture) Then
-                S_Park_L_Texture.Text = CStr(gl_tmp_S_Park.Texture)
+                S_Park_L_Texture.Text = gl_tmp_S_Park.Texture
                 Dim fichier As System.IO.FileInfo = New System.IO.FileInfo(gl_tmp_S_Park.Texture)
                 Dim wName As String
                 Dim wFicDir As String
