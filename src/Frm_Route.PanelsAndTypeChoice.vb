@@ -96,7 +96,7 @@ Partial Public Class Frm_Route
         S_Park_L_Texture.Text = gl_tmp_S_Park.Texture
 		S_Park_L_Sizes.Text = ""
 		
-		' An empty texture is replaced by the default concrete texture. The label set at 85 keeps
+		' An empty texture is replaced by the default concrete texture. The label set above keeps
 		' the empty value unless the file exists.
 		If gl_tmp_S_Park.Texture = "" Then
             gl_tmp_S_Park.Texture = Sys_AddSlashDir(Base_Resource) & "Textures_Jpg\R_Beton1.jpg"
@@ -111,13 +111,12 @@ Partial Public Class Frm_Route
                 wName = fichier.Name
                 wFicDir = fichier.DirectoryName
                 wExtension = fichier.Extension
-                Dim wfilename_sans_extension As String = Mid(wName, 1, Len(wName) - Len(wExtension))
+                Dim wFileName_sans_extension As String = Mid(wName, 1, Len(wName) - Len(wExtension))
 
                 gl_DirFic_TmpTexture = gl_tmp_S_Park.Texture
 
                 Dim wCoeffDim As Double
-                ' VB names are not case sensitive, so this is the local set at 101. A missing
-                ' entry gives "0", and Val turns it into 0.
+                ' A missing entry gives "0", and Val turns it into 0.
                 wCoeffDim = Val(SYST.IniReadValue("Parking_Taxiway", wFileName_sans_extension, "0", Base_Param))
                 S_Park_L_Resol_Theor.Text = PTrim_CStr(wCoeffDim)
 
@@ -496,7 +495,7 @@ Partial Public Class Frm_Route
 	Private Sub Cmd_Opt_Surf_OK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Cmd_Opt_Surf_OK.Click
 		
 		Fram_Opt_Surf_Tot.Visible = False
-        ' The flag is held at 1 while the chosen frame is filled, then cleared at 472.
+        ' The flag is held at 1 while the chosen frame is filled, then cleared at the end of this sub.
         Gl_Trt_Click_Init = 1
 		
 		' The frame is placed and shown before its fields are filled.

@@ -98,10 +98,9 @@ Module PSais
         PSais_AdjustBmp_surPic()
 
         rect = Frm.Pic.ClientRectangle
-        ' VB names ignore case, so this writes Sais_old_MilXRef_Pic / Sais_old_MilYRef_Pic, read
-        ' by PSais_ResizeScroll. It is taken after the map is placed and before any overlay is
-        ' drawn.
-        PSais_Pix_Pic_Vers_Ref(rect.Width / 2, rect.Height / 2, sais_old_MilXRef_Pic, sais_old_MilYRef_Pic)
+        ' Sais_old_MilXRef_Pic / Sais_old_MilYRef_Pic are read by PSais_ResizeScroll. They are
+        ' taken after the map is placed and before any overlay is drawn.
+        PSais_Pix_Pic_Vers_Ref(rect.Width / 2, rect.Height / 2, Sais_old_MilXRef_Pic, Sais_old_MilYRef_Pic)
 
         If Gl_FlTrtRoutes <> 0 Then
             PSais_RecupParamCtrl()
