@@ -267,9 +267,7 @@ Partial Public Class Frm
                     ' selection is drawn, so it can be painted back later to erase highlights.
                     ' Bitmap.Clone throws if the rectangle is not inside gl_Bitmap_PicMod, so that
                     ' bitmap must be at least as large as Pic's client area.
-                    If gl_Bitmap_PicOr IsNot Nothing Then gl_Bitmap_PicOr.Dispose()
-                    gl_Bitmap_PicOr = gl_Bitmap_PicMod.Clone(New Rectangle(0, 0, Pic.ClientRectangle.Width, Pic.ClientRectangle.Height), System.Drawing.Imaging.PixelFormat.Format24bppRgb)
-                    gl_blClone_PicMod_Fait = True
+                    PSais.PSais_Clone_PicMod()
                     PSais.PSais_Aff_Ttes_Crbes_Sel()
                     Pic.Image = gl_Bitmap_PicMod
 
@@ -326,9 +324,7 @@ Partial Public Class Frm
                     Sais_TbRt(Sais_JMaxRt).NbPts = Sais_TbRt(Sais_JMaxRt).NbPts + 1
 
 
-                    If gl_Bitmap_PicOr IsNot Nothing Then gl_Bitmap_PicOr.Dispose()
-                    gl_Bitmap_PicOr = gl_Bitmap_PicMod.Clone(New Rectangle(0, 0, Pic.ClientRectangle.Width, Pic.ClientRectangle.Height), System.Drawing.Imaging.PixelFormat.Format24bppRgb)
-                    gl_blClone_PicMod_Fait = True
+                    PSais.PSais_Clone_PicMod()
                     PSais.PSais_Aff_Ttes_Crbes_Sel()
                     Pic.Image = gl_Bitmap_PicMod
                     Pic.Focus()
@@ -348,9 +344,7 @@ Partial Public Class Frm
                 PSais.pSais_AddRtPtMult(Sais_RtPt_Ptr_EnCours)
 
 
-                If gl_Bitmap_PicOr IsNot Nothing Then gl_Bitmap_PicOr.Dispose()
-                gl_Bitmap_PicOr = gl_Bitmap_PicMod.Clone(New Rectangle(0, 0, Pic.ClientRectangle.Width, Pic.ClientRectangle.Height), System.Drawing.Imaging.PixelFormat.Format24bppRgb)
-                gl_blClone_PicMod_Fait = True
+                PSais.PSais_Clone_PicMod()
                 PSais.PSais_Aff_CrbPt_Sel()
                 Pic.Image = gl_Bitmap_PicMod
                 Pic.Focus()
@@ -392,9 +386,7 @@ nRtExtremPt:
                     Sais_RtPt_Ptr_EnCours = Sais_RtPtrTrouve
                     PSais.pSais_AddRtPtMult(Sais_RtPt_Ptr_EnCours)
                     PSais.PSais_Mod_1RtPt_Mult_Ln(Sais_RtPt_Ptr_EnCours, 1, 0) 'Add rubber tick
-                    If gl_Bitmap_PicOr IsNot Nothing Then gl_Bitmap_PicOr.Dispose()
-                    gl_Bitmap_PicOr = gl_Bitmap_PicMod.Clone(New Rectangle(0, 0, Pic.ClientRectangle.Width, Pic.ClientRectangle.Height), System.Drawing.Imaging.PixelFormat.Format24bppRgb)
-                    gl_blClone_PicMod_Fait = True
+                    PSais.PSais_Clone_PicMod()
 
                     PSais.PSais_Aff_CrbPt_Sel()
                     'Draw 1st bar of rubber until 2nd click
@@ -593,9 +585,7 @@ InsVertCommonCode:
                 Sais_RtPt_PtrPrec = Sais_TbRtPt(Sais_RtPt_Ptr_EnCours).PtrPrec
                 Sais_RtPt_PtrSuiv = Sais_TbRtPt(Sais_RtPt_Ptr_EnCours).PtrSuiv
                 PSais.psais_aff_tout()
-                If gl_Bitmap_PicOr IsNot Nothing Then gl_Bitmap_PicOr.Dispose()
-                gl_Bitmap_PicOr = gl_Bitmap_PicMod.Clone(New Rectangle(0, 0, Pic.ClientRectangle.Width, Pic.ClientRectangle.Height), System.Drawing.Imaging.PixelFormat.Format24bppRgb)
-                gl_blClone_PicMod_Fait = True
+                PSais.PSais_Clone_PicMod()
                 Exit Sub
 
 nRtSelPt:
@@ -626,9 +616,7 @@ nRtSelPt:
                         End If
                         Sais_FlWaitingDbleClick = 0
                         Sais_FlRt_1erExtrFait = 0
-                        If gl_Bitmap_PicOr IsNot Nothing Then gl_Bitmap_PicOr.Dispose()
-                        gl_Bitmap_PicOr = gl_Bitmap_PicMod.Clone(New Rectangle(0, 0, Pic.ClientRectangle.Width, Pic.ClientRectangle.Height), System.Drawing.Imaging.PixelFormat.Format24bppRgb)
-                        gl_blClone_PicMod_Fait = True
+                        PSais.PSais_Clone_PicMod()
                         Sais_RtPt_Fl_EnCours = 1
                         Sais_FlAttenteClick = 1
                         PSais.pSais_AddRtPtMult(Sais_RtPt_Ptr_EnCours)
@@ -695,9 +683,7 @@ nRtSelPt:
 
                         PSais.psais_aff_tout()
 
-                        If gl_Bitmap_PicOr IsNot Nothing Then gl_Bitmap_PicOr.Dispose()
-                        gl_Bitmap_PicOr = gl_Bitmap_PicMod.Clone(New Rectangle(0, 0, Pic.ClientRectangle.Width, Pic.ClientRectangle.Height), System.Drawing.Imaging.PixelFormat.Format24bppRgb)
-                        gl_blClone_PicMod_Fait = True
+                        PSais.PSais_Clone_PicMod()
 
 
                         Exit Sub
@@ -778,9 +764,7 @@ nRtSelPt:
                     End If
                 Next 'J
                 PSais.psais_aff_tout()
-                If gl_Bitmap_PicOr IsNot Nothing Then gl_Bitmap_PicOr.Dispose()
-                gl_Bitmap_PicOr = gl_Bitmap_PicMod.Clone(New Rectangle(0, 0, Pic.ClientRectangle.Width, Pic.ClientRectangle.Height), System.Drawing.Imaging.PixelFormat.Format24bppRgb)
-                gl_blClone_PicMod_Fait = True
+                PSais.PSais_Clone_PicMod()
 
                 Exit Sub
 
@@ -889,9 +873,7 @@ nRtSelPt:
                 PSais.PSais_AddObjMult(Sais_Jmax_TbS_Objet)
 
 
-                If gl_Bitmap_PicOr IsNot Nothing Then gl_Bitmap_PicOr.Dispose()
-                gl_Bitmap_PicOr = gl_Bitmap_PicMod.Clone(New Rectangle(0, 0, Pic.ClientRectangle.Width, Pic.ClientRectangle.Height), System.Drawing.Imaging.PixelFormat.Format24bppRgb)
-                gl_blClone_PicMod_Fait = True
+                PSais.PSais_Clone_PicMod()
                 PSais.PSais_Aff_1Obj(Sais_Jmax_TbS_Objet, True)
 
                 Pic.Image = gl_Bitmap_PicMod
@@ -973,9 +955,7 @@ nRtSelPt:
                     ' The snapshot is taken only before the first vertex is selected, so it holds
                     ' no vertex highlights when used for erasing.
                     If Sais_JMaxTbSelPtsMult = 0 Then
-                        If gl_Bitmap_PicOr IsNot Nothing Then gl_Bitmap_PicOr.Dispose()
-                        gl_Bitmap_PicOr = gl_Bitmap_PicMod.Clone(New Rectangle(0, 0, Pic.ClientRectangle.Width, Pic.ClientRectangle.Height), System.Drawing.Imaging.PixelFormat.Format24bppRgb)
-                        gl_blClone_PicMod_Fait = True
+                        PSais.PSais_Clone_PicMod()
                     End If
 
                     PSais.pSais_AddRtPtMult(Sais_RtPt_Ptr_EnCours)

@@ -111,22 +111,28 @@ Module PSais
             ' routines clear it. Bitmap.Clone with a rectangle throws OutOfMemoryException when
             ' the rectangle is outside the source, so Gl_Bitmap_PicMod must be at least the client
             ' size of Pic.
-            If Gl_Bitmap_PicOr IsNot Nothing Then Gl_Bitmap_PicOr.Dispose()
-            Gl_Bitmap_PicOr = Gl_Bitmap_PicMod.Clone(New Rectangle(0, 0, Frm.Pic.ClientRectangle.Width, Frm.Pic.ClientRectangle.Height), Imaging.PixelFormat.Format24bppRgb)
-            Gl_blClone_PicMod_Fait = True
+            PSais_Clone_PicMod()
             Frm.Pic.image = Gl_Bitmap_PicMod
         Else
             PSais_Aff_Non_Selectionnees_Ttes_Crb()
             Psais_Aff_Tous_Objets()
-            If Gl_Bitmap_PicOr IsNot Nothing Then Gl_Bitmap_PicOr.Dispose()
-            Gl_Bitmap_PicOr = Gl_Bitmap_PicMod.Clone(New Rectangle(0, 0, Frm.Pic.ClientRectangle.Width, Frm.Pic.ClientRectangle.Height), Imaging.PixelFormat.Format24bppRgb)
-            Gl_blClone_PicMod_Fait = True
+            PSais_Clone_PicMod()
             Frm.Pic.image = Gl_Bitmap_PicMod
         End If
 
         Cursor.Current = Cursors.Default
         Frm.Pic.Focus()
 
+    End Sub
+
+    ''' <summary>
+    ''' Replaces Gl_Bitmap_PicOr, released first, with a 24 bpp copy of Gl_Bitmap_PicMod the size of
+    ''' Pic's client area, and marks it as matching the current view.
+    ''' </summary>
+    Public Sub PSais_Clone_PicMod()
+        If Gl_Bitmap_PicOr IsNot Nothing Then Gl_Bitmap_PicOr.Dispose()
+        Gl_Bitmap_PicOr = Gl_Bitmap_PicMod.Clone(New Rectangle(0, 0, Frm.Pic.ClientRectangle.Width, Frm.Pic.ClientRectangle.Height), Imaging.PixelFormat.Format24bppRgb)
+        Gl_blClone_PicMod_Fait = True
     End Sub
 
     ''' <summary>
