@@ -1636,6 +1636,9 @@ Fini:
                                 Else
                                     WFin = WFin + 1
                                 End If
+                                ' The cut made at Suite ends at JPt, so the piece shrinks to
+                                ' the triangle JF1..WFin.
+                                JPt = WFin
                             End If
 
 Suite:
@@ -2150,11 +2153,12 @@ Exit_1:
 
         Loop
 
-End_:
         'Verif. degénerescence
         Call Api_Verif_Del_Poly_Degenerated_Apf(Apf_JMaxTbRt, ResDégén)
         If ResDégén = 1 Then Apf_JMaxTbRt = Apf_JMaxTbRt - 1
 
+' The aborts come here before any piece is added, so no earlier Apf record is checked.
+End_:
         WD = Nothing
 
     End Sub

@@ -205,6 +205,29 @@ Public Class CompileTests
     Assert.DoesNotContain("Mesh Mesh_01", wG)
   End Sub
 
+  ' A concave parking (9 corners, 61.035 m2) is cut into convex pieces that cover it once: the
+  ' faces of its mesh add up to its area.
+  <Fact>
+  Public Sub ConcaveParkingIsCoveredOnce()
+    Dim wCorners As String = "0110 12.4 18.5|0110 11.2 19.4|0110 12.4 14.4|0110 8.5 13.7|0110 7.7 25.5|0110 8 29.8|0110 9.6 27.5|0110 12.4 23.4|0110 15.9 23.1"
+    Dim wDir As String = LoadProject(Function(p) p.Replace("0100 6 6 24", "0100 6 6 29").Replace("0101 2 2 4", "0101 2 2 9") _
+      .Replace("0110 4 4" & vbLf & "0110 4 10" & vbLf & "0110 10 10" & vbLf & "0110 10 4", wCorners.Replace("|", vbLf)))
+    Compile(Park:=True)
+    Dim wMesh As String = Between(Cx(wDir, "G"), "Mesh Mesh_00 {", "MeshMaterialList")
+    Dim wPts() As Double = Nums(wMesh)
+    Dim wArea As Double = 0
+    For Each wFace As System.Text.RegularExpressions.Match In System.Text.RegularExpressions.Regex.Matches(wMesh, "\d+;([\d,]+);")
+      Dim wIdx() As Integer = Array.ConvertAll(wFace.Groups(1).Value.Split(","c), AddressOf Integer.Parse)
+      Dim wSum As Double = 0
+      For J As Integer = 0 To wIdx.Length - 1
+        Dim wA As Integer = 3 * wIdx(J), wB As Integer = 3 * wIdx((J + 1) Mod wIdx.Length)
+        wSum += wPts(wA) * wPts(wB + 1) - wPts(wB) * wPts(wA + 1)
+      Next
+      wArea += Math.Abs(wSum) / 2
+    Next
+    Assert.InRange(wArea, 61.03, 61.04)
+  End Sub
+
   <Fact>
   Public Sub LinesBoxWritesTheLineOnItsTexture()
     Dim wDir As String = LoadProject()
