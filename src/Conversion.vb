@@ -42,9 +42,9 @@ Module Conversion
             Exit Sub
         End If
         Issu = Val(Mid(StrTmp, lgChaine, 1))
-        ' Only 3 to 8 are accepted, that is zero to five integer digits. Anything else, a
+        ' Only 2 to 8 are accepted, that is zero to six integer digits. Anything else, a
         ' non-digit included, returns with OutVal 0 and OutStr empty.
-        If Issu > 8 Or Issu < 3 Then Exit Sub
+        If Issu > 8 Or Issu < 2 Then Exit Sub
         NbDecim = 8 - Issu
         J = lgChaine - 1
         I = 0
@@ -305,7 +305,8 @@ fin:
         ' Parses FileIn into the Gl_*DX tables and, when blCreatFileOut is set, writes FileOut
         ' from them. The extension picks the number decoder: ".CX" the encoded form, ".X" the
         ' plain form. Flerr: 1 file missing, 3 other extension, 4 no "xof" header, 5 braces
-        ' unbalanced at end of file, 6 unknown keyword, 7 extra word before "{".
+        ' unbalanced at end of file, 6 unknown keyword, 7 extra word before "{", or else the code
+        ' of the node decoder that failed.
         Dim flerrtmp As Integer
         Dim blFin As Boolean
         Dim IndiceMotReserveDX As Integer
@@ -325,7 +326,7 @@ fin:
         dirname = RefFileinf.DirectoryName()
         fileName = RefFileinf.Name()
         extension = RefFileinf.Extension()
-        StrWork2 = Mid(extension, 2, (Len(extension) - 1))
+        StrWork2 = Mid(extension, 2)
         If StrWork2.ToUpper = "CX" Then
             Gl_blFlagCX = True
         ElseIf StrWork2.ToUpper = "X" Then
@@ -381,6 +382,10 @@ nex:
                         Gl_TreeDX(Gl_JMax_TreeDX).PtrMotsReserves = 1   'l'index du motreserve dans TabMotsReserves
                         Gl_NodeCoursDX = Gl_JMax_TreeDX
                         RempTablesDX(Gl_JMax_TreeDX, blFin, flerrtmp)   'rempli les tables de la bdd
+                        If flerrtmp Then
+                            Flerr = flerrtmp
+                            GoTo fin
+                        End If
                         flagAccol = False
                         flagMotOk = False
                         GoTo nex
@@ -401,6 +406,10 @@ nex:
                         Gl_TreeDX(Gl_JMax_TreeDX).PtrMotsReserves = IndiceMotReserveDX
                         Gl_NodeCoursDX = Gl_JMax_TreeDX
                         RempTablesDX(Gl_JMax_TreeDX, blFin, flerrtmp)
+                        If flerrtmp Then
+                            Flerr = flerrtmp
+                            GoTo fin
+                        End If
                         flagAccol = False
                         flagMotOk = False
                         ' Close a TempPlate Level if necessary
